@@ -1,0 +1,134 @@
+Imports System.Math
+Imports System.Drawing.Printing
+Imports System.Data.SQLite
+
+
+Public Class FormConfig
+
+#Region "Variables"
+    Public Connection As SQLiteConnection
+
+    ''' <summary>
+    ''' Permet de recupere le nom de du com port (en string) 
+    ''' </summary>
+    ''' <returns>return com name</returns>
+    ''' <remarks></remarks>
+    Public Function GetComportName() As String
+        Dim f As String = ""
+        ' Selecting the saved index also changes the combo on the form. With no usable entry the
+        ' name falls back to "com1".
+        If My.Settings.comPortID < ComboBoxComPort.Items.Count Then
+            ComboBoxComPort.SelectedIndex = My.Settings.comPortID
+            f = ComboBoxComPort.Text
+        Else
+            ComboBoxComPort.SelectedIndex = -1
+
+        End If
+        If f = "" Then
+            f = "com1"
+        End If
+        Return f
+    End Function
+#End Region
+
+    ''' <summary>
+    ''' Diche liste of com name in combobox
+    ''' </summary>
+    ''' <remarks></remarks>
+    Public Sub New()
+        'Cette appel permet au concepteur Windows Form de s'occuper de l'initialisation du formulaire.
+        InitializeComponent()
+        Dim portnames As String()
+        portnames = IO.Ports.SerialPort.GetPortNames()
+        ComboBoxComPort.Items.AddRange(portnames)
+        TextBoxIpAdd.Visible = False
+        LabelIpAdd.Visible = False
+        CheckBoxRC2Mode.Visible = True
+        ComboBoxComPort.Visible = True
+        LabelComPort.Visible = True
+
+
+    End Sub
+
+    Private Sub ButtonOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonOK.Click
+        If TextBoxTrackName.Text = "" Then
+            MsgBox(My.Resources.ConfigString1, MsgBoxStyle.Information, "Config")
+            TextBoxTrackName.Focus()
+            Exit Sub
+        End If
+
+        SaveMysettings()
+        MsgBox(My.Resources.ConfigString2, MsgBoxStyle.Information, "Config")
+
+        Me.Close()
+    End Sub
+    ''' <summary>
+    ''' save data in settings
+    ''' </summary>
+    ''' <remarks></remarks>
+    Private Sub SaveMysettings()
+        Try
+            My.Settings.trackName = TextBoxTrackName.Text
+            ' CDbl parses with the current culture and CInt rounds half to even, so "12.5" saves
+            ' 12 and "13.5" saves 14. Text that cannot be converted jumps to the Catch and Save is
+            ' never reached.
+            My.Settings.lapMin = CInt(CDbl(TextBoxMinLap.Text))
+            My.Settings.lapMax = CInt(CDbl(TextBoxMaxLap.Text))
+            My.Settings.timeReadLang = ComboBoxTimeReadLanguage.SelectedIndex
+            My.Settings.soundStartOfRace = ComboBoxSoundRaceStart.SelectedIndex
+            If RadioButtonSFFrontOfGrid.Checked Then
+                My.Settings.ignoreFirstLapWhenFlagStart = True
+            Else
+                My.Settings.ignoreFirstLapWhenFlagStart = False
+            End If
+            My.Settings.comPortID = ComboBoxComPort.SelectedIndex
+            My.Settings.decoderIPAdd = TextBoxIpAdd.Text
+            My.Settings.rc2Mode = CheckBoxRC2Mode.Checked
+            My.Settings.shutdownPasswd = CheckBoxApplicationShutdown.Checked
+            My.Settings.startCallGap = NumericUpDownStartCallGap.Value
+            My.Settings.Save()
+
+        Catch ex As Exception
+
+            MsgBox(My.Resources.ConfigString3, MsgBoxStyle.Information, "Config")
+        End Try
+    End Sub
+
+    Private Sub ButtonCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonCancel.Click
+        Me.Close()
+    End Sub
+
+    ''' <summary>
+    ''' Activated fires each time the form regains focus, so switching away and back reloads saved
+    ''' values over unsaved edits.
+    ''' </summary>
+    Private Sub FormConfig_Activated(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Activated
+        TextBoxTrackName.Text = My.Settings.trackName
+        TextBoxMinLap.Text = My.Settings.lapMin.ToString
+        TextBoxMaxLap.Text = My.Settings.lapMax.ToString
+        ' Saved values outside the list's item range throw here.
+        ComboBoxTimeReadLanguage.SelectedIndex = My.Settings.timeReadLang
+        ComboBoxSoundRaceStart.SelectedIndex = My.Settings.soundStartOfRace
+        If My.Settings.ignoreFirstLapWhenFlagStart Then
+            RadioButtonSFFrontOfGrid.Checked = True
+        Else
+            RadioButtonSFBehindOfGrid.Checked = True
+        End If
+        ' The index points into the port list read once in New, so if ports appear or vanish it
+        ' can select a different port.
+        If My.Settings.comPortID < ComboBoxComPort.Items.Count Then
+            ComboBoxComPort.SelectedIndex = My.Settings.comPortID
+        Else
+            ComboBoxComPort.SelectedIndex = -1
+        End If
+        TextBoxIpAdd.Text = My.Settings.decoderIPAdd
+        CheckBoxRC2Mode.Checked = My.Settings.rc2Mode
+        CheckBoxApplicationShutdown.Checked = My.Settings.shutdownPasswd
+
+        ' Value must lie between 1.0 and 3.0, the designer Minimum and Maximum, or the assignment
+        ' throws.
+        NumericUpDownStartCallGap.Value = My.Settings.startCallGap
+        CheckBoxRC2Mode.Visible = True
+
+    End Sub
+End Class
