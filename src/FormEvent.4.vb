@@ -5,6 +5,16 @@ Imports System.Data.SQLite
 Partial Public Class FormEvent
     Inherits System.Windows.Forms.Form
 
+    ''' <summary>
+    ''' The grid whose order column a grouping sets; the values are the round codes of
+    ''' CDecoder_Base.RoundCdType.
+    ''' </summary>
+    Public Enum TargetGrid As Integer
+        cp = 0
+        qf = 1
+        final = 2
+    End Enum
+
 #Region "組み分け処理-----------------------------------------------------------------------"
 
     Private Sub ButtonCPGrouping_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonCPGrouping.Click

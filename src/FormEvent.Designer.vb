@@ -564,7 +564,7 @@ Partial Class FormEvent
         Me.ComboBoxFinalRaceType.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.ComboBoxFinalRaceType.Enabled = False
         Me.ComboBoxFinalRaceType.FormattingEnabled = True
-        Me.ComboBoxFinalRaceType.Items.AddRange(New Object() {"BestLap", "CBest3Lap", "LapAndTime"})
+        Me.ComboBoxFinalRaceType.Items.AddRange(New Object() {"Best Lap", "Cont. Best 3Lap", "Lap And Time"})
         Me.ComboBoxFinalRaceType.Location = New System.Drawing.Point(6, 68)
         Me.ComboBoxFinalRaceType.Name = "ComboBoxFinalRaceType"
         Me.ComboBoxFinalRaceType.Size = New System.Drawing.Size(127, 20)

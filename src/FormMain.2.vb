@@ -398,8 +398,8 @@ Partial Public Class FormMain
     End Sub
 
     Private Sub ButtonEventSetup_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ButtonEventSetup.Click
-        ' Event setup is only allowed while the race status is rsInit.
-        If mDecoder.RaceStatus <> CDecoder_Base.RaceStatusType.rsInit Then
+        ' Event setup is only allowed while the race status is rsStop.
+        If mDecoder.RaceStatus <> CDecoder_Base.RaceStatusType.rsStop Then
             MsgBox("You can not run 'Event Config' during the race")
             Exit Sub
         End If

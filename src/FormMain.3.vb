@@ -180,7 +180,7 @@ Partial Public Class FormMain
 
                 End Select
 
-                If mDecoder.RaceStatus <> CDecoder_Base.RaceStatusType.rsReady Then
+                If mDecoder.RaceStatus <> CDecoder_Base.RaceStatusType.rsCheck Then
                     If mEvent.RaceIdentify.RoundNum > 1 And (mEvent.CurrentGridOrder = 0 Or mEvent.CurrentGridOrder = 2 Or mEvent.CurrentGridOrder = 1) Then
                         ' Only rows above this one in the current sort are counted, so NPos
                         ' depends on the ORDER BY chosen earlier. Example: Pos 5 and NPosB 3, with
@@ -477,7 +477,7 @@ Partial Public Class FormMain
                 .Columns("NPos").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
 
                 '2010.05.20 Renewal↓
-                If mDecoder.RaceStatus = CDecoder_Base.RaceStatusType.rsReady Then
+                If mDecoder.RaceStatus = CDecoder_Base.RaceStatusType.rsCheck Then
                     .Columns("NPos").Visible = False
                     .Columns("Pos").Visible = True
                 Else
@@ -586,7 +586,7 @@ Partial Public Class FormMain
             AddNotRunDriverList()
 
             'エントリーをなくす?? タイム順に戻す
-            If mDecoder.RaceStatus = CDecoder_Base.RaceStatusType.rsReady Then
+            If mDecoder.RaceStatus = CDecoder_Base.RaceStatusType.rsCheck Then
                 posList.Clear()
             End If
 

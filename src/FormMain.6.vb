@@ -402,19 +402,19 @@ Partial Public Class FormMain
     Private Sub SetDataTableResult()
         Select Case mEvent.CurrentGridOrder
 
-            Case CEvent.OrderType.RaceTimeBest
+            Case CRaceClass.GridOrder.LapAndTime
                 SetDataTableResultBest()
-            Case CEvent.OrderType.LapTimeBest
+            Case CRaceClass.GridOrder.BestLap
                 SetDataTableResultBest()
-            Case CEvent.OrderType.Best3LapTimeBest
+            Case CRaceClass.GridOrder.CBest3Lap
                 SetDataTableResultBest()
-            Case CEvent.OrderType.RaceTimeOnePoint
+            Case CRaceClass.GridOrder.PointLapAndTime
                 SetDataTableResultPoint()
-            Case CEvent.OrderType.LapNumOnePoint
+            Case CRaceClass.GridOrder.FinalPoint
                 SetDataTableResultPoint()
-            Case CEvent.OrderType.BestLapOnePoint
+            Case CRaceClass.GridOrder.PointBestLap
                 SetDataTableResultPoint()
-            Case CEvent.OrderType.GLapOnePoint
+            Case CRaceClass.GridOrder.PointGLap
                 SetDataTableResultPoint()
         End Select
     End Sub

@@ -151,22 +151,22 @@ Partial Public Class FormMain
             Dim gridName As String = ""
             ' GO_Finish and GP_L leave the grid name empty in the header.
             Select Case mEvent.CurrentGridOrder
-                Case CRaceClass.GridOrder.G
+                Case CRaceClass.GridOrder.Untouched
                     gridName = "CP Best L"
-                Case CRaceClass.GridOrder.Point_L
+                Case CRaceClass.GridOrder.PointLapAndTime
                     gridName = "Point L"
-                Case CRaceClass.GridOrder.Point_G
+                Case CRaceClass.GridOrder.PointGLap
                     gridName = "Point G"
-                Case CRaceClass.GridOrder.Point_BL
+                Case CRaceClass.GridOrder.PointBestLap
                     gridName = "Point Best L"
-                Case CRaceClass.GridOrder.Best_Lap
+                Case CRaceClass.GridOrder.BestLap
                     gridName = "Best LAP"
-                Case CRaceClass.GridOrder.Continuous_3L
+                Case CRaceClass.GridOrder.CBest3Lap
                     gridName = "Cont. 3L"
-                Case CRaceClass.GridOrder.Best_Time
+                Case CRaceClass.GridOrder.LapAndTime
                     gridName = "Best Time"
-                Case CRaceClass.GridOrder.GO_Finish
-                Case CRaceClass.GridOrder.GP_L
+                Case CRaceClass.GridOrder.FinalLapAndTime
+                Case CRaceClass.GridOrder.FinalPoint
             End Select
             Dim txtContents As String = _
                 "#" & mEvent.EventName & vbTab & mEvent.RaceIdentify.ClassName & vbTab & gridName & vbTab & vbCrLf
@@ -179,10 +179,10 @@ Partial Public Class FormMain
                 End If
 
                 Select Case mEvent.CurrentGridOrder
-                    Case CRaceClass.GridOrder.G,
-                        CRaceClass.GridOrder.Point_L,
-                        CRaceClass.GridOrder.Point_G,
-                        CRaceClass.GridOrder.Point_BL
+                    Case CRaceClass.GridOrder.Untouched,
+                        CRaceClass.GridOrder.PointLapAndTime,
+                        CRaceClass.GridOrder.PointGLap,
+                        CRaceClass.GridOrder.PointBestLap
 
                         If Not IsDBNull(dataTableResult.Rows(i).Item("session_time")) Then
                             lTimeSec = dataTableResult.Rows(i).Item("session_time") / 1000
@@ -197,9 +197,9 @@ Partial Public Class FormMain
                                     Fix(Fix(lTimeSec) / 60).ToString & ":" &
                                     (Fix(lTimeSec) - Fix(Fix(lTimeSec) / 60) * 60).ToString("00") &
                                     (lTimeSec - Fix(lTimeSec)).ToString(".000") & vbTab
-                    Case CRaceClass.GridOrder.Best_Lap,
-                        CRaceClass.GridOrder.Continuous_3L,
-                        CRaceClass.GridOrder.Best_Time
+                    Case CRaceClass.GridOrder.BestLap,
+                        CRaceClass.GridOrder.CBest3Lap,
+                        CRaceClass.GridOrder.LapAndTime
 
                         If Not IsDBNull(dataTableResult.Rows(i).Item("best_time")) Then
                             lTimeSec = dataTableResult.Rows(i).Item("best_time") / 1000
@@ -212,8 +212,8 @@ Partial Public Class FormMain
                                     Fix(Fix(lTimeSec) / 60).ToString & ":" &
                                     (Fix(lTimeSec) - Fix(Fix(lTimeSec) / 60) * 60).ToString("00") &
                                     (lTimeSec - Fix(lTimeSec)).ToString(".000") & vbTab
-                    Case CRaceClass.GridOrder.GO_Finish
-                    Case CRaceClass.GridOrder.GP_L
+                    Case CRaceClass.GridOrder.FinalLapAndTime
+                    Case CRaceClass.GridOrder.FinalPoint
                 End Select
 
                 ' This second Select ends each row with its lap column and line break. GO_Finish
@@ -221,19 +221,19 @@ Partial Public Class FormMain
                 ' cell makes the division throw. The writer opens only after the loop, so the
                 ' previous resultBoard.txt then stays unchanged.
                 Select Case mEvent.CurrentGridOrder
-                    Case CRaceClass.GridOrder.GO_Finish
-                    Case CRaceClass.GridOrder.GP_L
-                    Case CRaceClass.GridOrder.Point_L
+                    Case CRaceClass.GridOrder.FinalLapAndTime
+                    Case CRaceClass.GridOrder.FinalPoint
+                    Case CRaceClass.GridOrder.PointLapAndTime
                         txtContents = txtContents & (dataTableResult.Rows(i).Item("best_lap") / 1000).ToString("0.000") & vbTab & vbCrLf
-                    Case CRaceClass.GridOrder.Point_G
+                    Case CRaceClass.GridOrder.PointGLap
                         txtContents = txtContents & (dataTableResult.Rows(i).Item("cont2_best_lap") / 1000).ToString("0.000") & vbTab & vbCrLf
-                    Case CRaceClass.GridOrder.G, CRaceClass.GridOrder.Point_BL
+                    Case CRaceClass.GridOrder.Untouched, CRaceClass.GridOrder.PointBestLap
                         txtContents = txtContents & (dataTableResult.Rows(i).Item("best_lap") / 1000).ToString("0.000") & vbTab & vbCrLf
-                    Case CRaceClass.GridOrder.Best_Lap
+                    Case CRaceClass.GridOrder.BestLap
                         txtContents = txtContents & (dataTableResult.Rows(i).Item("best_lap") / 1000).ToString("0.000") & vbTab & vbCrLf
-                    Case CRaceClass.GridOrder.Continuous_3L
+                    Case CRaceClass.GridOrder.CBest3Lap
                         txtContents = txtContents & (dataTableResult.Rows(i).Item("cont_best_lap") / 1000).ToString("0.000") & vbTab & vbCrLf
-                    Case CRaceClass.GridOrder.Best_Time
+                    Case CRaceClass.GridOrder.LapAndTime
                         txtContents = txtContents & (dataTableResult.Rows(i).Item("best_lap") / 1000).ToString("0.000") & vbTab & vbCrLf
                     Case Else
                 End Select
