@@ -230,7 +230,7 @@ Public Class CDecoderMylaps
     Public Sub WriteDebugLog(ByVal message As String)
         Try
             ' Logディレクトリのパス
-            Dim logDir As String = ".\debugLogs"
+            Dim logDir As String = "./debugLogs"
 
             ' Logディレクトリが存在しない場合は作成
             If Not System.IO.Directory.Exists(logDir) Then

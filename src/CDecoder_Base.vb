@@ -243,8 +243,8 @@ Public Class CDecoder_Base
         mDB = New CDatabase(_appMode)
         mMailSender = New CMailSender(mDB)
         Dim lDateTimeStr As String = DateTime.Now.ToString("yyyyMMdd-HHmmss")
-        rawDataFileName = Application.StartupPath & String.Format("\raw-data\{0}-{1}.txt", rawDataFilePrefix, lDateTimeStr)
-        exceptionLogFileName = Application.StartupPath & String.Format("\Exception{0}.log", lDateTimeStr)
+        rawDataFileName = Application.StartupPath & String.Format("/raw-data/{0}-{1}.txt", rawDataFilePrefix, lDateTimeStr)
+        exceptionLogFileName = Application.StartupPath & String.Format("/Exception{0}.log", lDateTimeStr)
 
         ' 使わないファイルを削除
         Try

@@ -17,7 +17,7 @@ Public Class CLiveRace
     ''' <summary>
     ''' Built from the executable's location, so the working directory does not matter.
     ''' </summary>
-    Private csvBaseDir As String = GetDirectoryName(GetExecutingAssembly.Location) & "\csv\"
+    Private csvBaseDir As String = GetDirectoryName(GetExecutingAssembly.Location) & "/csv/"
 
     ''' <summary>
     ''' Computed once when the object is created, so a failing directory lookup stops the object
@@ -36,7 +36,7 @@ Public Class CLiveRace
 
         Dim csvEventDir As String = csvBaseDir & pEventID
 
-        If GetCsvFileToStr(csvEventDir & "\classInfo.txt", strResult) Then
+        If GetCsvFileToStr(csvEventDir & "/classInfo.txt", strResult) Then
             If SendResult(sid, pEventID, "0", "classInfo.txt", strResult) = False Then
                 MsgBox("Upload False", MsgBoxStyle.OkOnly)
                 Return False
@@ -45,7 +45,7 @@ Public Class CLiveRace
             MsgBox("no Printed Result", MsgBoxStyle.OkOnly)
             Return False
         End If
-        If GetCsvFileToStr(csvEventDir & "\eventInfo.txt", strResult) Then
+        If GetCsvFileToStr(csvEventDir & "/eventInfo.txt", strResult) Then
             If SendResult(sid, pEventID, "0", "eventInfo.txt", strResult) = False Then
                 MsgBox("Upload False", MsgBoxStyle.OkOnly)
                 Return False
@@ -61,7 +61,7 @@ Public Class CLiveRace
         ' With no subdirectories, only the two info files are sent, and the result is still
         ' reported as finished.
         For i = 0 To csvClassDirArray.Count - 1
-            Dim csvCls As String() = csvClassDirArray(i).Split("\"c)
+            Dim csvCls As String() = csvClassDirArray(i).Split("/"c)
             Dim csvClass As String = csvCls(csvCls.Count - 1)
             Dim csvHeatFile As String() = System.IO.Directory.GetFiles(csvClassDirArray(i), "*", System.IO.SearchOption.AllDirectories)
             For j = 0 To csvHeatFile.Count - 1

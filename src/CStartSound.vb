@@ -50,7 +50,7 @@ Public Class CStartSound
         Dim soundFilePass As String
         ' For car "12" the file is "12s.wav" in the language folder. A missing file is
         ' skipped, but the gap is still kept.
-        soundFilePass = "wave\" & Lang & "\" & pCarNo & "s.wav"
+        soundFilePass = "wave/" & Lang & "/" & pCarNo & "s.wav"
         If System.IO.File.Exists(soundFilePass) Then
             PlayerStartSound.SoundLocation = soundFilePass
             PlayerStartSound.Load()

@@ -5,7 +5,7 @@ Imports System.Threading
 
 ''' <summary>
 ''' Plays queued lap-time readouts on a permanent background thread, plus one-off sounds. Files
-''' are looked up under "wave\" relative to the working directory. A missing file plays nothing
+''' are looked up under "wave/" relative to the working directory. A missing file plays nothing
 ''' and raises no error.
 ''' </summary>
 Public Class CTimeSound
@@ -42,7 +42,7 @@ Public Class CTimeSound
     ''' </summary>
     Private Sub LoadSoundFile()
         Dim soundFilePass As String
-        soundFilePass = "wave\pass.wav"
+        soundFilePass = "wave/pass.wav"
         If System.IO.File.Exists(soundFilePass) Then
             PlayerPass.SoundLocation = soundFilePass
             PlayerPass.Load()
@@ -78,7 +78,7 @@ Public Class CTimeSound
     Public Sub PlayBeepSoundT()
         _NowPlay = True
         Dim soundFilePass As String
-        soundFilePass = "wave\beep.wav"
+        soundFilePass = "wave/beep.wav"
         If System.IO.File.Exists(soundFilePass) Then
             PlayerCommon.SoundLocation = soundFilePass
             PlayerCommon.Load()
@@ -98,7 +98,7 @@ Public Class CTimeSound
         Lang = My.Settings.timeReadLang.ToString
 
         Dim soundFilePass As String
-        soundFilePass = "wave\" & Lang & "\start.wav"
+        soundFilePass = "wave/" & Lang & "/start.wav"
         If System.IO.File.Exists(soundFilePass) Then
             PlayerCommon.SoundLocation = soundFilePass
             PlayerCommon.Load()
@@ -114,7 +114,7 @@ Public Class CTimeSound
     Public Sub PlayTrackOpen()
         _NowPlay = True
         Dim soundFilePass As String
-        soundFilePass = "wave\TrackOpen.wav"
+        soundFilePass = "wave/TrackOpen.wav"
         If System.IO.File.Exists(soundFilePass) Then
             PlayerCommon.SoundLocation = soundFilePass
             PlayerCommon.Load()
@@ -142,7 +142,7 @@ Public Class CTimeSound
         _NowPlay = True
         Dim soundFilePass As String
 
-        soundFilePass = "wave\start3countdown.wav"
+        soundFilePass = "wave/start3countdown.wav"
         If System.IO.File.Exists(soundFilePass) Then
             PlayerCommon.SoundLocation = soundFilePass
             PlayerCommon.Load()
@@ -154,7 +154,7 @@ Public Class CTimeSound
         _NowPlay = True
         Dim soundFilePass As String
 
-        soundFilePass = "wave\start.wav"
+        soundFilePass = "wave/start.wav"
         If System.IO.File.Exists(soundFilePass) Then
             PlayerCommon.SoundLocation = soundFilePass
             PlayerCommon.Load()
@@ -167,7 +167,7 @@ Public Class CTimeSound
         _NowPlay = True
         Dim soundFilePass As String
 
-        soundFilePass = "wave\start2.wav"
+        soundFilePass = "wave/start2.wav"
         If System.IO.File.Exists(soundFilePass) Then
             PlayerCommon.SoundLocation = soundFilePass
             PlayerCommon.Load()
@@ -179,7 +179,7 @@ Public Class CTimeSound
         _NowPlay = True
         Dim soundFilePass As String
 
-        soundFilePass = "wave\start3.wav"
+        soundFilePass = "wave/start3.wav"
         If System.IO.File.Exists(soundFilePass) Then
             PlayerCommon.SoundLocation = soundFilePass
             PlayerCommon.Load()
@@ -201,7 +201,7 @@ Public Class CTimeSound
     Public Sub PlayTimeUpT()
         _NowPlay = True
         Dim soundFilePass As String
-        soundFilePass = "wave\" & Lang & "\" & "timeup.wav"
+        soundFilePass = "wave/" & Lang & "/" & "timeup.wav"
         If System.IO.File.Exists(soundFilePass) Then
             PlayerCommon.SoundLocation = soundFilePass
             PlayerCommon.Load()
@@ -218,7 +218,7 @@ Public Class CTimeSound
         _NowPlay = True
         Lang = My.Settings.timeReadLang.ToString
 
-        Dim soundFilePass As String = "wave\" & Lang & "\" & pMin.ToString & "min_to_go.wav"
+        Dim soundFilePass As String = "wave/" & Lang & "/" & pMin.ToString & "min_to_go.wav"
         If System.IO.File.Exists(soundFilePass) Then
             PlayerCommon.SoundLocation = soundFilePass
             PlayerCommon.Load()
@@ -273,9 +273,9 @@ Public Class CTimeSound
             Dim milli As String
             ' CChar(". ") takes only its first character, so the split is on '.' alone.
             sec = pLapTime.Split(CChar(". "))(0).Substring(Len(pLapTime.Split(CChar(". "))(0)) - 1, 1)
-            Dim soundFilePass As String = "wave\" & Lang & "\jihou_" & CInt(sec).ToString("0") & "byou_01.wav"
+            Dim soundFilePass As String = "wave/" & Lang & "/jihou_" & CInt(sec).ToString("0") & "byou_01.wav"
             milli = pLapTime.Split(CChar(". "))(1).Substring(0, 1)
-            Dim soundFilePass2 As String = "wave\" & Lang & "\num" & CInt(milli).ToString("000") & "_01.wav"
+            Dim soundFilePass2 As String = "wave/" & Lang & "/num" & CInt(milli).ToString("000") & "_01.wav"
             If System.IO.File.Exists(soundFilePass) And System.IO.File.Exists(soundFilePass2) Then
 
                 ' 連結後の音声再生　'http://oshiete.goo.ne.jp/qa/2367717.html

@@ -10,10 +10,7 @@ Public Class DialogDriverImp
     End Sub
 
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
-        If Not System.IO.File.Exists(TextBoxFileName.Text) Then
-            MessageBox.Show("File not found")
-            Return
-        End If
+        If Not System.IO.File.Exists(TextBoxFileName.Text) Then Return
         Me.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.Close()
     End Sub

@@ -18,7 +18,6 @@ Public Class DialogEvent
 
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
         If TextBoxEventName.Text.Trim = "" Then
-            MessageBox.Show("イベント名を入力してください")
             TextBoxEventName.Focus()
             Return
         End If

@@ -46,7 +46,6 @@ Public Class DialogEventClass
         Dim lNums(lBoxes.Length - 1) As Integer
         For i As Integer = 0 To lBoxes.Length - 1
             If Not Integer.TryParse(lBoxes(i).Text, lNums(i)) OrElse lNums(i) < 0 OrElse (i >= 4 And lNums(i) < 1) Then
-                MessageBox.Show("数値を入力してください")
                 lBoxes(i).Focus()
                 lBoxes(i).SelectAll()
                 Return

@@ -14,9 +14,7 @@ Public Class DialogEventDriverChangeTPN
 
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
         Dim lNewTpNo As String = TextBoxNewTpNo.Text.Trim
-        If lNewTpNo = "" Or lNewTpNo = tmpDriverInfo.TpNo Then Return
-        If lNewTpNo.Length <> 7 Then
-            MessageBox.Show("ポンダー番号は7桁で入力してください")
+        If lNewTpNo = "" Or lNewTpNo = tmpDriverInfo.TpNo Or lNewTpNo.Length <> 7 Then
             TextBoxNewTpNo.SelectAll()
             Return
         End If

@@ -336,10 +336,10 @@ label1:
             ' Output goes to the csv folder beside the executable, under the event ID padded to 4
             ' digits, e.g. 7 gives "0007". CreateDirectory does nothing if the folder already
             ' exists.
-            Dim p0 As String = IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location) + "\csv\" + mEvent.RaceIdentify.EventID.ToString("0000")
+            Dim p0 As String = IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location) + "/csv/" + mEvent.RaceIdentify.EventID.ToString("0000")
             IO.Directory.CreateDirectory(p0)
             ' False overwrites any earlier file instead of appending.
-            My.Computer.FileSystem.WriteAllText(p0 + "\eventInfo.txt", fileText, False)
+            My.Computer.FileSystem.WriteAllText(p0 + "/eventInfo.txt", fileText, False)
         Catch ex As Exception
             mLogger.PostExceptionLog("ExportEventInfo ", ex.Message)
         End Try
@@ -354,9 +354,9 @@ label1:
                 ' One line per class, holding the class name, a tab, then the ID.
                 fileText += mEvent.ClassList(i).ClassName + vbTab + mEvent.ClassList(i).ID.ToString + vbCrLf
             Next
-            Dim p0 As String = IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location) + "\csv\" + mEvent.RaceIdentify.EventID.ToString("0000")
+            Dim p0 As String = IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location) + "/csv/" + mEvent.RaceIdentify.EventID.ToString("0000")
             IO.Directory.CreateDirectory(p0)
-            My.Computer.FileSystem.WriteAllText(p0 + "\classInfo.txt", fileText, False)
+            My.Computer.FileSystem.WriteAllText(p0 + "/classInfo.txt", fileText, False)
         Catch ex As Exception
             mLogger.PostExceptionLog("ExportClassInfo ", ex.Message)
         End Try

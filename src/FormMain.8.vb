@@ -102,9 +102,9 @@ Partial Public Class FormMain
 
             ' Example: event 7, class 3 gives <exe folder>\csv\0007\3. The content is
             ' tab-separated even though the file is named .csv.
-            Dim dirPath As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location) & "\csv\" & mEvent.RaceIdentify.EventID.ToString("0000") & "\" & mEvent.RaceIdentify.ClassID.ToString
+            Dim dirPath As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location) & "/csv/" & mEvent.RaceIdentify.EventID.ToString("0000") & "/" & mEvent.RaceIdentify.ClassID.ToString
             Directory.CreateDirectory(dirPath)
-            Dim csvfileName As String = dirPath & "\" & ComboBoxRound.SelectedItem.ToString.Replace(" ", "") & "_" & ComboBoxHeat.SelectedItem.ToString.Replace(" ", "") & ".csv"
+            Dim csvfileName As String = dirPath & "/" & ComboBoxRound.SelectedItem.ToString.Replace(" ", "") & "_" & ComboBoxHeat.SelectedItem.ToString.Replace(" ", "") & ".csv"
             ' Overwrites any earlier export for the same round and heat. The write is the last
             ' step, so an exception before it leaves the old file as it was.
             My.Computer.FileSystem.WriteAllText(csvfileName, content & vbCrLf, False)
