@@ -460,7 +460,7 @@ Partial Public Class FormMain
                 .Columns("AveLap").DefaultCellStyle.Format = "##0.000"
 
                 'FLaps
-                .Columns("Flaps").Width = 50
+                .Columns("FLaps").Width = 50
                 .Columns("FLaps").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
 
                 'FRunTime
@@ -515,11 +515,11 @@ Partial Public Class FormMain
                 ' lap-and-time race while running.
                 If mEvent.CurrentRaceMode = CDecoder_Base.RaceModeType.Endurance And mEvent.CurrentStartMode = CDecoder_Base.StartModeType.smStagger And mDecoder.RaceStatus = CDecoder_Base.RaceStatusType.rsStart And mEvent.CurrentRaceType = CRaceClass.RaceType.LapAndTime Then
                     .Columns("AveLap").Visible = True
-                    .Columns("Flaps").Visible = True
+                    .Columns("FLaps").Visible = True
                     .Columns("FRunTime").Visible = True
                 Else
                     .Columns("AveLap").Visible = False
-                    .Columns("Flaps").Visible = False
+                    .Columns("FLaps").Visible = False
                     .Columns("FRunTime").Visible = False
                 End If
 
