@@ -506,7 +506,7 @@ Public Class CResult
                 " and class_id = " & pClassId.ToString & _
                 " and round_cd = " & pSrcRoundId.ToString & _
                 " and round_num = " & roundnum.ToString & _
-                " order by (laps + lap_adjust) desc, (session_time + time_adjust)"
+                " order by (laps + lap_adjust) desc, (session_time + time_adjust * 1000)"
 
             adp = New SQLiteDataAdapter(sql, _connection)
             dt.Rows.Clear()
@@ -527,7 +527,7 @@ Public Class CResult
                         ' The adjusted values are stored per round and later reused for the
                         ' best-round slots.
                         lapsGCup = .Item("laps") + .Item("lap_adjust")
-                        raceTimeGCup = .Item("session_time") + .Item("time_adjust")
+                        raceTimeGCup = .Item("session_time") + .Item("time_adjust") * 1000
                     End With
 
                     With rPoint(n)

@@ -778,6 +778,7 @@ Partial Public Class FormMain
             Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.DataGridViewLapCheckDriver.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
+        Me.DataGridViewLapCheckDriver.ContextMenuStrip = Me.ContextMenuStripLapCheckDriver
         Me.DataGridViewLapCheckDriver.Location = New System.Drawing.Point(0, 36)
         Me.DataGridViewLapCheckDriver.MultiSelect = False
         Me.DataGridViewLapCheckDriver.Name = "DataGridViewLapCheckDriver"

@@ -336,11 +336,11 @@ Partial Public Class FormMain
     End Sub
 
     Private Sub TabControlMain_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TabControlMain.SelectedIndexChanged
-        ' Only tabs 0 and 1 are refreshed on selection.
+        ' Only the Main tab (0) and the Lap Check tab (3) are refreshed on selection.
         Select Case TabControlMain.SelectedIndex
             Case 0
                 UpdateViewMain()
-            Case 1
+            Case 3
                 UpdateDataGridViewLapCheckDriver()
                 UpdateDataGridViewLapCheckSession()
                 UpdateDataGridViewLapCheckLap()

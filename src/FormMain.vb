@@ -152,6 +152,7 @@ Partial Public Class FormMain
         ' timers and InitItems are gated.
         If bContinue = True Then
             TimerUpdateClock.Start()
+            TimerPostStatus.Start()
             InitItems()
             ' Forms timers tick on the UI thread, so no tick runs until Load returns. The view
             ' timer is still started only after InitItems has set the combo boxes.
