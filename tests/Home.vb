@@ -33,6 +33,41 @@ Friend Module Home
         End Get
     End Property
 
+    ''' <summary>
+    ''' An event made as a user makes it: event and class through their dialogs' values, entries
+    ''' imported from a tab-separated file, QF heats grouped in entry order by FormEvent. It
+    ''' becomes the main window's event with QF 1, its class and heat 1 selected.
+    ''' </summary>
+    Public Function NewRaceEvent(ByVal pName As String, ByVal pHeatSize As Integer, ByVal ParamArray pTpNos() As String) As CEvent
+        Dim lMain As FormMain = Main
+        Dim lEvent As New CEvent(FormMain.con) With {.EventName = pName, .CPRaceCount = 0, .QFRaceCount = 2, .FinalRaceCount = 1}
+        lEvent.EventID = lEvent.GetNewEventId
+        lEvent.Write()
+        Dim lClass As New CRaceClass With {.EventId = lEvent.EventID, .ID = 1, .ClassName = "Junior", .QFHeatMaxSize = pHeatSize, .FinalHeatMaxSizeA = pHeatSize, .FinalHeatMaxSize = pHeatSize}
+        lClass.Write(FormMain.con)
+        Dim lFile As String = IO.Path.GetTempFileName()
+        IO.File.WriteAllLines(lFile, pTpNos.Select(Function(t, i) t & vbTab & "Driver " & (i + 1).ToString))
+        Call New CRaceDriver().DriverListImport(FormMain.con, lEvent.EventID, lClass.ID, lFile)
+        lEvent.FindByID(lEvent.EventID)
+        lMain.mEvent = lEvent
+        CallPrivate(Forms.FormEvent, "SetOrderType", FormEvent.TargetGrid.qf, CRaceClass.GridOrder.Input)
+        CallPrivate(Forms.FormEvent, "GroupingQF")
+        lEvent.ReLoad()
+        lEvent.RaceIdentifySetFromCombo(0, 0, 0)
+        Return lEvent
+    End Function
+
+    ''' <summary>Waits up to five seconds for a condition the decoder's threads make true.</summary>
+    Public Function WaitFor(ByVal pCondition As Func(Of Boolean)) As Boolean
+        Dim lLimit As Date = Now.AddSeconds(5)
+        Do Until pCondition()
+            If Now > lLimit Then Return False
+            Threading.Thread.Sleep(50)
+            Windows.Forms.Application.DoEvents()
+        Loop
+        Return True
+    End Function
+
     ''' <summary>Calls a member the forms keep private, as their buttons do.</summary>
     Public Function CallPrivate(ByVal pTarget As Object, ByVal pName As String, ByVal ParamArray pArgs() As Object) As Object
         Dim lMethod As MethodInfo = pTarget.GetType().GetMethod(pName, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public)
