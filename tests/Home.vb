@@ -10,6 +10,16 @@ Imports System.Reflection
 Friend Module Home
 
     Private mStarted As Boolean
+    Private WithEvents mAnswerTimer As New Windows.Forms.Timer With {.Interval = 200}
+
+    ''' <summary>How the tests answer the program's message boxes, as a user would click.</summary>
+    Public Property Answer As Windows.Forms.DialogResult = Windows.Forms.DialogResult.OK
+
+    Private Sub mAnswerTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles mAnswerTimer.Tick
+        For Each lForm As Windows.Forms.Form In Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).ToList()
+            If lForm.GetType().Name.StartsWith("MessageBox") Then lForm.DialogResult = Answer
+        Next
+    End Sub
 
     Public ReadOnly Property Forms As Global.Race.My.MyProject.MyForms
         Get
@@ -26,6 +36,7 @@ Friend Module Home
                 Dim lDir As String = IO.Path.Combine(IO.Path.GetTempPath(), "race-tests-" & Guid.NewGuid.ToString("N"))
                 IO.Directory.CreateDirectory(lDir)
                 Environment.CurrentDirectory = lDir
+                mAnswerTimer.Start()
                 Forms.FormMain.Show()
                 Windows.Forms.Application.DoEvents()
             End If
