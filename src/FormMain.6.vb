@@ -136,7 +136,7 @@ Partial Public Class FormMain
             If mResult.DataTableResult.Rows(iRow).Item("Name").ToString <> "" Then
                 strDriver = mResult.DataTableResult.Rows(iRow).Item("Name").ToString
             Else
-                strDriver = mResult.DataTableResult.Rows(iRow).Item("tp_no").ToString
+                strDriver = mResult.DataTableResult.Rows(iRow).Item("TpNo").ToString
             End If
             e.Graphics.DrawString(strDriver, printFontB, Brushes.Black, x1 + 40, yD + iLineCount * printFontB.Height)
 
@@ -328,7 +328,7 @@ Partial Public Class FormMain
             If tempDataTable.Rows(iRow).Item("Name").ToString <> "" Then
                 strDriver = tempDataTable.Rows(iRow).Item("Name").ToString
             Else
-                strDriver = tempDataTable.Rows(iRow).Item("tp_no").ToString
+                strDriver = tempDataTable.Rows(iRow).Item("TpNo").ToString
             End If
             e.Graphics.DrawString(strDriver, printFontB, Brushes.Black, x1 + 40, yD + iLineCount * printFontB.Height)
             e.Graphics.DrawString(tempDataTable.Rows(iRow).Item("Team").ToString, printFontB, Brushes.Black, x1 + 210, yD + iLineCount * printFontB.Height)

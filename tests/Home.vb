@@ -12,6 +12,12 @@ Friend Module Home
     Private mStarted As Boolean
     Private WithEvents mAnswerTimer As New Windows.Forms.Timer With {.Interval = 200}
 
+    Public ReadOnly Property Played As String
+        Get
+            Return IO.Path.Combine(Environment.CurrentDirectory, "played.raw")
+        End Get
+    End Property
+
     ''' <summary>How the tests answer the program's message boxes, as a user would click.</summary>
     Public Property Answer As Windows.Forms.DialogResult = Windows.Forms.DialogResult.OK
 
@@ -37,6 +43,15 @@ Friend Module Home
                 IO.Directory.CreateDirectory(lDir)
                 Environment.CurrentDirectory = lDir
                 mAnswerTimer.Start()
+                ' The wave files beside the program, and ALSA's file plugin as the sound device
+                ' (as the start script sets it): what is played lands in played.raw.
+                For Each lWave As String In IO.Directory.GetFiles(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "wave"), "*.wav", IO.SearchOption.AllDirectories)
+                    Dim lTo As String = IO.Path.Combine(lDir, lWave.Substring(AppDomain.CurrentDomain.BaseDirectory.TrimEnd("/"c).Length + 1))
+                    IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(lTo))
+                    IO.File.Copy(lWave, lTo)
+                Next
+                IO.File.WriteAllText("alsa.conf", "pcm.!default { type file; slave.pcm ""null""; file """ & Played & """; format ""raw"" }" & vbLf)
+                Environment.SetEnvironmentVariable("ALSA_CONFIG_PATH", "/usr/share/alsa/alsa.conf:" & IO.Path.Combine(lDir, "alsa.conf"))
                 Forms.FormMain.Show()
                 Windows.Forms.Application.DoEvents()
             End If
