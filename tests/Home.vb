@@ -83,6 +83,21 @@ Friend Module Home
         Return lEvent
     End Function
 
+    ''' <summary>
+    ''' Times the selected heat of an event through the decoder's own lap rules: each passing is
+    ''' "transponder milliseconds" (decoder time), then the race is stopped.
+    ''' </summary>
+    Public Sub RunHeat(ByVal pEvent As CEvent, ByVal ParamArray pPassings() As String)
+        With pEvent.RaceIdentify
+            FormMain.mDecoder.RaceStart(pEvent)
+            For Each lPassing As String In pPassings
+                Dim lParts() As String = lPassing.Split(" "c)
+                FormMain.mDecoder.SetPassData(Now.ToString("yyyy-MM-dd HH:mm:ss.fff"), lParts(0), CLng(lParts(1)), 40, 120, .EventID, .ClassID, .RoundCD, .RoundNum, .HeatName)
+            Next
+            FormMain.mDecoder.RaceStop()
+        End With
+    End Sub
+
     ''' <summary>Waits up to five seconds for a condition the decoder's threads make true.</summary>
     Public Function WaitFor(ByVal pCondition As Func(Of Boolean)) As Boolean
         Dim lLimit As Date = Now.AddSeconds(5)
