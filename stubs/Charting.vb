@@ -93,11 +93,20 @@ Namespace Global.System.Windows.Forms.DataVisualization.Charting
         Public YValue As Double
     End Class
 
+    ''' <summary>Each change repaints the chart that holds the points.</summary>
     Public Class DataPointCollection
         Inherits List(Of DataPoint)
 
+        Friend Chart As Control
+
         Public Sub AddXY(ByVal pX As Object, ByVal pY As Object)
             Add(New DataPoint With {.XValue = pX, .YValue = CDbl(pY)})
+            If Chart IsNot Nothing Then Chart.Invalidate()
+        End Sub
+
+        Public Shadows Sub Clear()
+            MyBase.Clear()
+            If Chart IsNot Nothing Then Chart.Invalidate()
         End Sub
     End Class
 
@@ -131,11 +140,28 @@ Namespace Global.System.Windows.Forms.DataVisualization.Charting
     Public Class SeriesCollection
         Inherits NamedList(Of Series)
 
+        Private ReadOnly mChart As Control
+
+        Public Sub New(ByVal pChart As Control)
+            mChart = pChart
+        End Sub
+
         Public Overloads Function Add(ByVal pName As String) As Series
             Dim lSeries As New Series With {.Name = pName}
             Add(lSeries)
             Return lSeries
         End Function
+
+        Public Overloads Sub Add(ByVal pSeries As Series)
+            MyBase.Add(pSeries)
+            pSeries.Points.Chart = mChart
+            mChart.Invalidate()
+        End Sub
+
+        Public Shadows Sub Clear()
+            MyBase.Clear()
+            mChart.Invalidate()
+        End Sub
     End Class
 
     Public Class Chart
@@ -144,12 +170,13 @@ Namespace Global.System.Windows.Forms.DataVisualization.Charting
 
         Public ReadOnly Property ChartAreas As New NamedList(Of ChartArea)
         Public ReadOnly Property Legends As New NamedList(Of Legend)
-        Public ReadOnly Property Series As New SeriesCollection
+        Public ReadOnly Property Series As SeriesCollection
         Public Property Palette As ChartColorPalette
 
         Private Shared ReadOnly Colors() As Drawing.Color = {Drawing.Color.RoyalBlue, Drawing.Color.OrangeRed, Drawing.Color.ForestGreen, Drawing.Color.DarkOrange, Drawing.Color.Purple, Drawing.Color.Teal, Drawing.Color.Brown, Drawing.Color.Magenta, Drawing.Color.Olive, Drawing.Color.SteelBlue}
 
         Public Sub New()
+            Series = New SeriesCollection(Me)
             BackColor = Drawing.Color.White
             DoubleBuffered = True
         End Sub
@@ -170,7 +197,7 @@ Namespace Global.System.Windows.Forms.DataVisualization.Charting
             Dim g As Drawing.Graphics = e.Graphics
             Dim lArea As ChartArea = If(ChartAreas.Count > 0, ChartAreas(0), New ChartArea)
             Dim lPoints = Series.SelectMany(Function(s) s.Points).ToList()
-            Dim lPlot As New Drawing.Rectangle(50, 10, CInt(Width * lArea.Position.Width / 100) - 60, Height - 40)
+            Dim lPlot As New Drawing.Rectangle(50, 10, If(lArea.Position.Auto, Width - 220, CInt(Width * lArea.Position.Width / 100) - 60), Height - 40)
             If lPlot.Width < 10 Or lPlot.Height < 10 Then Return
             g.DrawRectangle(Drawing.Pens.Black, lPlot)
             If lPoints.Count = 0 Then Return
