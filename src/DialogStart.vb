@@ -86,6 +86,8 @@ Public Class DialogStart
         adapter.Fill(dataTableStartOrder)
         adapter.Dispose()
         With DataGridViewStartOrder
+            ' Rebinding makes the grid take the columns that the last-round query adds.
+            .DataSource = Nothing
             .DataSource = dataTableStartOrder
             ' These indexes follow the select list: 0 tp_no, 1 CarNo, 2 Name, 3 Memo, 4 Team, 5
             ' Check, 6 Hit, 7 Strength. Reordering either query breaks them.
