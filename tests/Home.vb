@@ -10,7 +10,7 @@ Imports System.Reflection
 Friend Module Home
 
     Private mStarted As Boolean
-    Private WithEvents mAnswerTimer As New Windows.Forms.Timer With {.Interval = 200}
+    Private mAnswerTimer As Threading.Timer
 
     Public ReadOnly Property Played As String
         Get
@@ -21,9 +21,10 @@ Friend Module Home
     ''' <summary>How the tests answer the program's message boxes, as a user would click.</summary>
     Public Property Answer As Windows.Forms.DialogResult = Windows.Forms.DialogResult.OK
 
-    Private Sub mAnswerTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles mAnswerTimer.Tick
+    ''' <summary>Tests run on several threads, so the boxes are answered on their own.</summary>
+    Private Sub AnswerBoxes(ByVal pState As Object)
         For Each lForm As Windows.Forms.Form In Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).ToList()
-            If lForm.GetType().Name.StartsWith("MessageBox") Then lForm.DialogResult = Answer
+            If lForm.GetType().Name.StartsWith("MessageBox") AndAlso lForm.IsHandleCreated Then lForm.BeginInvoke(Sub() lForm.DialogResult = Answer)
         Next
     End Sub
 
@@ -42,7 +43,7 @@ Friend Module Home
                 Dim lDir As String = IO.Path.Combine(IO.Path.GetTempPath(), "race-tests-" & Guid.NewGuid.ToString("N"))
                 IO.Directory.CreateDirectory(lDir)
                 Environment.CurrentDirectory = lDir
-                mAnswerTimer.Start()
+                mAnswerTimer = New Threading.Timer(AddressOf AnswerBoxes, Nothing, 200, 200)
                 ' The wave files beside the program, and ALSA's file plugin as the sound device
                 ' (as the start script sets it): what is played lands in played.raw.
                 For Each lWave As String In IO.Directory.GetFiles(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "wave"), "*.wav", IO.SearchOption.AllDirectories)

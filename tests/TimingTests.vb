@@ -56,4 +56,21 @@ Public Class TimingTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub StartCheckListsLastRoundOrderAndMarksPassings()
+        Dim lEvent As CEvent = NewRaceEvent("Start Cup", 10, "8000001", "8000002", "8000003")
+        RunHeat(lEvent, "8000001 100000", "8000002 100000", "8000003 100000",
+                "8000001 112000", "8000002 111000", "8000003 113000")
+        lEvent.RaceIdentifySetFromCombo(1, 0, 0)
+        FormMain.mDecoder.mDB.WriteCarNo(lEvent.RaceIdentify)
+        FormMain.mDecoder.RaceTPChk()
+        Forms.DialogStart.SetRaceIdent(lEvent.RaceIdentify)
+        Dim lOrder As DataTable = Forms.DialogStart.dataTableStartOrder
+        Assert.Equal({"8000002", "8000001", "8000003"}, lOrder.Rows.Cast(Of DataRow).Select(Function(r) r("tp_no").ToString))
+        FormMain.mDecoder.TPCheckQ.Enqueue(New PassingDataMylaps With {.TransponderNumber = 8000003, .NumberOfHit = 40, .SignalStrength = 120})
+        CallPrivate(Forms.DialogStart, "ProcessPassData")
+        Assert.Equal({"", "", "OK"}, lOrder.Rows.Cast(Of DataRow).Select(Function(r) r("Check").ToString))
+        FormMain.mDecoder.RaceStop()
+    End Sub
+
 End Class
