@@ -20,111 +20,125 @@ Public Class EventTests
 
     <Fact>
     Public Sub EventWrittenThroughDialogReadsBack()
-        Dim lEvent As CEvent = NewEvent("Spring Cup")
-        Dim lRead As New CEvent(FormMain.con)
-        lRead.FindByID(lEvent.EventID)
-        Assert.Equal("Spring Cup", lRead.EventName)
-        Assert.Equal(2, lRead.EventDates)
-        Assert.Equal(1, lRead.CPRaceCount)
-        Assert.Equal(2, lRead.QFRaceCount)
-        Assert.Equal(1, lRead.FinalRaceCount)
+        OnUi(Sub()
+            Dim lEvent As CEvent = NewEvent("Spring Cup")
+            Dim lRead As New CEvent(FormMain.con)
+            lRead.FindByID(lEvent.EventID)
+            Assert.Equal("Spring Cup", lRead.EventName)
+            Assert.Equal(2, lRead.EventDates)
+            Assert.Equal(1, lRead.CPRaceCount)
+            Assert.Equal(2, lRead.QFRaceCount)
+            Assert.Equal(1, lRead.FinalRaceCount)
+        End Sub)
     End Sub
 
     <Fact>
     Public Sub EventDialogRefusesEmptyNameAndCancelKeepsEvent()
-        Dim lEvent As New CEvent(FormMain.con) With {.EventName = "Kept"}
-        Forms.DialogEvent.InitInfo(lEvent)
-        Forms.DialogEvent.TextBoxEventName.Text = " "
-        CallPrivate(Forms.DialogEvent, "OK_Button_Click")
-        Assert.Equal("Kept", lEvent.EventName)
+        OnUi(Sub()
+            Dim lEvent As New CEvent(FormMain.con) With {.EventName = "Kept"}
+            Forms.DialogEvent.InitInfo(lEvent)
+            Forms.DialogEvent.TextBoxEventName.Text = " "
+            CallPrivate(Forms.DialogEvent, "OK_Button_Click")
+            Assert.Equal("Kept", lEvent.EventName)
+        End Sub)
     End Sub
 
     <Fact>
     Public Sub CopyMakesNewEventWithItsClassesAndDeleteHidesIt()
-        Dim lEvent As CEvent = NewRaceEvent("Copy Cup", 10)
-        Dim lOldId As Integer = lEvent.EventID
-        lEvent.Copy()
-        lEvent.Write()
-        Assert.NotEqual(lOldId, lEvent.EventID)
-        Assert.Equal("Copy Cup copy", Query("select event_name from m_event where id = @p0", lEvent.EventID).Rows(0)(0))
-        Assert.Equal(1, Query("select * from m_class where event_id = @p0 and class_name = 'Junior'", lEvent.EventID).Rows.Count)
-        lEvent.Delete()
-        Dim lList As New CEvent(FormMain.con)
-        lList.GetEventNameList()
-        Assert.DoesNotContain(lList.EventNameList, Function(x) x.EventID = lEvent.EventID)
-        Assert.Contains(lList.EventNameList, Function(x) x.EventID = lOldId)
+        OnUi(Sub()
+            Dim lEvent As CEvent = NewRaceEvent("Copy Cup", 10)
+            Dim lOldId As Integer = lEvent.EventID
+            lEvent.Copy()
+            lEvent.Write()
+            Assert.NotEqual(lOldId, lEvent.EventID)
+            Assert.Equal("Copy Cup copy", Query("select event_name from m_event where id = @p0", lEvent.EventID).Rows(0)(0))
+            Assert.Equal(1, Query("select * from m_class where event_id = @p0 and class_name = 'Junior'", lEvent.EventID).Rows.Count)
+            lEvent.Delete()
+            Dim lList As New CEvent(FormMain.con)
+            lList.GetEventNameList()
+            Assert.DoesNotContain(lList.EventNameList, Function(x) x.EventID = lEvent.EventID)
+            Assert.Contains(lList.EventNameList, Function(x) x.EventID = lOldId)
+        End Sub)
     End Sub
 
     <Fact>
     Public Sub ClassDialogWritesItsFieldsAndRefusesEmptyHeats()
-        Dim lEvent As CEvent = NewRaceEvent("Class Cup", 10)
-        Dim lClass As CRaceClass = lEvent.ClassList(0)
-        Forms.DialogEventClass.InitInfo(lClass)
-        Forms.DialogEventClass.TextBoxQFDrivers.Text = "0"
-        CallPrivate(Forms.DialogEventClass, "OK_Button_Click")
-        Assert.Equal(10, lClass.QFHeatMaxSize)
-        Forms.DialogEventClass.TextBoxClassName.Text = "Senior"
-        Forms.DialogEventClass.TextBoxQFDrivers.Text = "8"
-        Forms.DialogEventClass.ComboBoxQFRaceType.SelectedIndex = 1
-        Forms.DialogEventClass.ComboBoxFinalGridOrder.SelectedIndex = 3
-        Forms.DialogEventClass.ComboBoxQFPointNumber.SelectedIndex = 1
-        CallPrivate(Forms.DialogEventClass, "OK_Button_Click")
-        lClass.Update(FormMain.con)
-        lEvent.FindByID(lEvent.EventID)
-        With lEvent.ClassList(0)
-            Assert.Equal("Senior", .ClassName)
-            Assert.Equal(8, .QFHeatMaxSize)
-            Assert.Equal(CRaceClass.RaceType.GLap, .QFRaceType)
-            Assert.Equal(CRaceClass.GridOrder.PointGLap, .FinalGridOrder)
-            Assert.Equal(2, .QFPointNumber)
-        End With
+        OnUi(Sub()
+            Dim lEvent As CEvent = NewRaceEvent("Class Cup", 10)
+            Dim lClass As CRaceClass = lEvent.ClassList(0)
+            Forms.DialogEventClass.InitInfo(lClass)
+            Forms.DialogEventClass.TextBoxQFDrivers.Text = "0"
+            CallPrivate(Forms.DialogEventClass, "OK_Button_Click")
+            Assert.Equal(10, lClass.QFHeatMaxSize)
+            Forms.DialogEventClass.TextBoxClassName.Text = "Senior"
+            Forms.DialogEventClass.TextBoxQFDrivers.Text = "8"
+            Forms.DialogEventClass.ComboBoxQFRaceType.SelectedIndex = 1
+            Forms.DialogEventClass.ComboBoxFinalGridOrder.SelectedIndex = 3
+            Forms.DialogEventClass.ComboBoxQFPointNumber.SelectedIndex = 1
+            CallPrivate(Forms.DialogEventClass, "OK_Button_Click")
+            lClass.Update(FormMain.con)
+            lEvent.FindByID(lEvent.EventID)
+            With lEvent.ClassList(0)
+                Assert.Equal("Senior", .ClassName)
+                Assert.Equal(8, .QFHeatMaxSize)
+                Assert.Equal(CRaceClass.RaceType.GLap, .QFRaceType)
+                Assert.Equal(CRaceClass.GridOrder.PointGLap, .FinalGridOrder)
+                Assert.Equal(2, .QFPointNumber)
+            End With
+        End Sub)
     End Sub
 
     <Fact>
     Public Sub ImportSkipsShortRowsAndNumbersBlankTransponders()
-        Dim lEvent As CEvent = NewRaceEvent("Import Cup", 10)
-        Call New CRaceDriver().DriverListImport(FormMain.con, lEvent.EventID, 1, IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data", "entries.txt"))
-        Dim lRows As DataTable = Query("select tp_no, driver_name, driver_memo, driver_team from m_entry where event_id = @p0 order by id", lEvent.EventID)
-        Assert.Equal(4, lRows.Rows.Count)
-        Assert.Equal("サトウ", lRows.Rows(0)("driver_memo"))
-        Assert.StartsWith("E", lRows.Rows(2)("tp_no").ToString)
-        Assert.Equal("タカハシ", lRows.Rows(2)("driver_memo"))
-        Assert.Equal("Tanaka Shiro", lRows.Rows(3)("driver_name"))
-        Assert.Equal("Team Blue", lRows.Rows(3)("driver_team"))
+        OnUi(Sub()
+            Dim lEvent As CEvent = NewRaceEvent("Import Cup", 10)
+            Call New CRaceDriver().DriverListImport(FormMain.con, lEvent.EventID, 1, IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data", "entries.txt"))
+            Dim lRows As DataTable = Query("select tp_no, driver_name, driver_memo, driver_team from m_entry where event_id = @p0 order by id", lEvent.EventID)
+            Assert.Equal(4, lRows.Rows.Count)
+            Assert.Equal("サトウ", lRows.Rows(0)("driver_memo"))
+            Assert.StartsWith("E", lRows.Rows(2)("tp_no").ToString)
+            Assert.Equal("タカハシ", lRows.Rows(2)("driver_memo"))
+            Assert.Equal("Tanaka Shiro", lRows.Rows(3)("driver_name"))
+            Assert.Equal("Team Blue", lRows.Rows(3)("driver_team"))
+        End Sub)
     End Sub
 
     <Fact>
     Public Sub QualifyingHeatsSpreadFromTheLastAndFinalFillsMainAFirst()
-        Dim lEvent As CEvent = NewRaceEvent("Grouping Cup", 2, "5000001", "5000002", "5000003", "5000004", "5000005")
-        Dim lQF As DataTable = Query("select tp_no, qf_heat, qf_car_no from m_entry where event_id = @p0 order by id", lEvent.EventID)
-        Assert.Equal({"Heat 3", "Heat 3", "Heat 2", "Heat 2", "Heat 1"}, lQF.Rows.Cast(Of DataRow).Select(Function(r) r("qf_heat").ToString))
-        Assert.Equal({"1", "2", "1", "2", "1"}, lQF.Rows.Cast(Of DataRow).Select(Function(r) r("qf_car_no").ToString))
+        OnUi(Sub()
+            Dim lEvent As CEvent = NewRaceEvent("Grouping Cup", 2, "5000001", "5000002", "5000003", "5000004", "5000005")
+            Dim lQF As DataTable = Query("select tp_no, qf_heat, qf_car_no from m_entry where event_id = @p0 order by id", lEvent.EventID)
+            Assert.Equal({"Heat 3", "Heat 3", "Heat 2", "Heat 2", "Heat 1"}, lQF.Rows.Cast(Of DataRow).Select(Function(r) r("qf_heat").ToString))
+            Assert.Equal({"1", "2", "1", "2", "1"}, lQF.Rows.Cast(Of DataRow).Select(Function(r) r("qf_car_no").ToString))
 
-        Query("update m_class set final_heat_max_size_a = 3, final_heat_max_size = 1 where event_id = @p0", lEvent.EventID)
-        CallPrivate(Forms.FormEvent, "SetOrderType", FormEvent.TargetGrid.final, CRaceClass.GridOrder.Input)
-        CallPrivate(Forms.FormEvent, "GroupingFinal")
-        Dim lFinal As DataTable = Query("select final_heat, final_car_no from m_entry where event_id = @p0 order by id", lEvent.EventID)
-        Assert.Equal({"Main A", "Main A", "Main A", "Main B", "Main C"}, lFinal.Rows.Cast(Of DataRow).Select(Function(r) r("final_heat").ToString))
-        Assert.Equal({"1", "2", "3", "1", "1"}, lFinal.Rows.Cast(Of DataRow).Select(Function(r) r("final_car_no").ToString))
+            Query("update m_class set final_heat_max_size_a = 3, final_heat_max_size = 1 where event_id = @p0", lEvent.EventID)
+            CallPrivate(Forms.FormEvent, "SetOrderType", FormEvent.TargetGrid.final, CRaceClass.GridOrder.Input)
+            CallPrivate(Forms.FormEvent, "GroupingFinal")
+            Dim lFinal As DataTable = Query("select final_heat, final_car_no from m_entry where event_id = @p0 order by id", lEvent.EventID)
+            Assert.Equal({"Main A", "Main A", "Main A", "Main B", "Main C"}, lFinal.Rows.Cast(Of DataRow).Select(Function(r) r("final_heat").ToString))
+            Assert.Equal({"1", "2", "3", "1", "1"}, lFinal.Rows.Cast(Of DataRow).Select(Function(r) r("final_car_no").ToString))
+        End Sub)
     End Sub
 
     <Fact>
     Public Sub TransponderChangeAndNameSuggestion()
-        Dim lEvent As CEvent = NewRaceEvent("Entry Cup", 10, "6000001", "6000002")
-        Dim lDriver As New CRaceDriver With {.EventID = lEvent.EventID, .ClassID = 1, .TpNo = "6000001"}
-        Forms.DialogEventDriverChangeTPN.tmpDriverInfo = lDriver
-        CallPrivate(Forms.DialogEventDriverChangeTPN, "DialogEventDriverChangeTPN_Load")
-        Forms.DialogEventDriverChangeTPN.TextBoxNewTpNo.Text = "6000001"
-        CallPrivate(Forms.DialogEventDriverChangeTPN, "OK_Button_Click")
-        Assert.Equal("6000001", lDriver.TpNo)
-        Forms.DialogEventDriverChangeTPN.TextBoxNewTpNo.Text = "6000009"
-        CallPrivate(Forms.DialogEventDriverChangeTPN, "OK_Button_Click")
-        FormMain.mDecoder.mDB.ChangeTPN("6000001", lDriver.TpNo, lEvent.EventID, 1)
-        Assert.Equal(1, Query("select * from m_entry where event_id = @p0 and tp_no = '6000009'", lEvent.EventID).Rows.Count)
+        OnUi(Sub()
+            Dim lEvent As CEvent = NewRaceEvent("Entry Cup", 10, "6000001", "6000002")
+            Dim lDriver As New CRaceDriver With {.EventID = lEvent.EventID, .ClassID = 1, .TpNo = "6000001"}
+            Forms.DialogEventDriverChangeTPN.tmpDriverInfo = lDriver
+            CallPrivate(Forms.DialogEventDriverChangeTPN, "DialogEventDriverChangeTPN_Load")
+            Forms.DialogEventDriverChangeTPN.TextBoxNewTpNo.Text = "6000001"
+            CallPrivate(Forms.DialogEventDriverChangeTPN, "OK_Button_Click")
+            Assert.Equal("6000001", lDriver.TpNo)
+            Forms.DialogEventDriverChangeTPN.TextBoxNewTpNo.Text = "6000009"
+            CallPrivate(Forms.DialogEventDriverChangeTPN, "OK_Button_Click")
+            FormMain.mDecoder.mDB.ChangeTPN("6000001", lDriver.TpNo, lEvent.EventID, 1)
+            Assert.Equal(1, Query("select * from m_entry where event_id = @p0 and tp_no = '6000009'", lEvent.EventID).Rows.Count)
 
-        Dim lFound As List(Of CRaceDriver) = New CRaceDriver().Sugest(FormMain.con, "", "Driver", "", "")
-        Forms.DialogEventDriverSuggest.SetData(lFound)
-        Assert.Equal(lFound.Select(Function(d) d.TpNo), Forms.DialogEventDriverSuggest.DataGridViewDriverList.Rows.Cast(Of Windows.Forms.DataGridViewRow).Select(Function(r) r.Cells(0).Value.ToString))
+            Dim lFound As List(Of CRaceDriver) = New CRaceDriver().Sugest(FormMain.con, "", "Driver", "", "")
+            Forms.DialogEventDriverSuggest.SetData(lFound)
+            Assert.Equal(lFound.Select(Function(d) d.TpNo), Forms.DialogEventDriverSuggest.DataGridViewDriverList.Rows.Cast(Of Windows.Forms.DataGridViewRow).Select(Function(r) r.Cells(0).Value.ToString))
+        End Sub)
     End Sub
 
 End Class

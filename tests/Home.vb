@@ -34,6 +34,37 @@ Friend Module Home
         End Get
     End Property
 
+    Private mUi As Windows.Forms.Control
+
+    ''' <summary>
+    ''' Default form instances belong to the thread that asks for them, and the program reaches
+    ''' its forms through them; so every test runs on one thread with a message loop, as the
+    ''' program's own code runs on its UI thread.
+    ''' </summary>
+    Public Sub OnUi(ByVal pTest As Action)
+        If mUi Is Nothing Then
+            Dim lReady As New Threading.ManualResetEvent(False)
+            Dim lThread As New Threading.Thread(Sub()
+                                                    mUi = New Windows.Forms.Control()
+                                                    mUi.CreateControl()
+                                                    lReady.Set()
+                                                    Windows.Forms.Application.Run()
+                                                End Sub) With {.IsBackground = True}
+            lThread.SetApartmentState(Threading.ApartmentState.STA)
+            lThread.Start()
+            lReady.WaitOne()
+        End If
+        Dim lError As Exception = Nothing
+        mUi.Invoke(Sub()
+                       Try
+                           pTest()
+                       Catch ex As Exception
+                           lError = ex
+                       End Try
+                   End Sub)
+        If lError IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(lError).Throw()
+    End Sub
+
     Public ReadOnly Property Main As FormMain
         Get
             If Not mStarted Then

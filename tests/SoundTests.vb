@@ -10,32 +10,36 @@ Public Class SoundTests
 
     <Fact>
     Public Sub LapTimeIsReadAsSecondsDigitThenTenths()
-        Dim lMain As FormMain = Home.Main
-        Global.Race.My.MySettings.Default.timeReadLang = 0
-        Dim lTimeSound As New CTimeSound()
-        CallPrivate(lTimeSound, "PlaySound", "83.456")
-        Dim lClip() As Byte = CType(Player(lTimeSound, "PlayerCommon").Stream, IO.MemoryStream).ToArray()
-        Dim lSeconds() As Byte = IO.File.ReadAllBytes("wave/0/jihou_3byou_01.wav")
-        Dim lTenths() As Byte = IO.File.ReadAllBytes("wave/0/num004_01.wav")
-        ' One data chunk: the seconds digit's samples, then the tenths digit's.
-        Assert.Equal(lSeconds.Length - 44 + lTenths.Length - 44, BitConverter.ToInt32(lClip, 40))
-        Assert.Equal(lSeconds.Skip(44).Concat(lTenths.Skip(44)), lClip.Skip(44))
-        Assert.Equal(lClip.Length, BitConverter.ToInt32(lClip, 4))
+        OnUi(Sub()
+            Dim lMain As FormMain = Home.Main
+            Global.Race.My.MySettings.Default.timeReadLang = 0
+            Dim lTimeSound As New CTimeSound()
+            CallPrivate(lTimeSound, "PlaySound", "83.456")
+            Dim lClip() As Byte = CType(Player(lTimeSound, "PlayerCommon").Stream, IO.MemoryStream).ToArray()
+            Dim lSeconds() As Byte = IO.File.ReadAllBytes("wave/0/jihou_3byou_01.wav")
+            Dim lTenths() As Byte = IO.File.ReadAllBytes("wave/0/num004_01.wav")
+            ' One data chunk: the seconds digit's samples, then the tenths digit's.
+            Assert.Equal(lSeconds.Length - 44 + lTenths.Length - 44, BitConverter.ToInt32(lClip, 40))
+            Assert.Equal(lSeconds.Skip(44).Concat(lTenths.Skip(44)), lClip.Skip(44))
+            Assert.Equal(lClip.Length, BitConverter.ToInt32(lClip, 4))
+        End Sub)
     End Sub
 
     <Fact>
     Public Sub StartOrderCallsFollowTheQueue()
-        Dim lMain As FormMain = Home.Main
-        Global.Race.My.MySettings.Default.timeReadLang = 1
-        Global.Race.My.MySettings.Default.startCallGap = 1
-        Dim lSound As New CStartSound()
-        lSound.SetSoundQ("12")
-        lSound.SetSoundQ("3")
-        lSound.PlayStartOrderSound()
-        Assert.True(WaitFor(Function() Player(lSound, "PlayerStartSound").SoundLocation = "wave/1/12s.wav"))
-        Assert.True(WaitFor(Function() Player(lSound, "PlayerStartSound").SoundLocation = "wave/1/3s.wav"))
-        Assert.True(WaitFor(Function() lSound.PlayLeftCount = 0))
-        Global.Race.My.MySettings.Default.timeReadLang = 0
+        OnUi(Sub()
+            Dim lMain As FormMain = Home.Main
+            Global.Race.My.MySettings.Default.timeReadLang = 1
+            Global.Race.My.MySettings.Default.startCallGap = 1
+            Dim lSound As New CStartSound()
+            lSound.SetSoundQ("12")
+            lSound.SetSoundQ("3")
+            lSound.PlayStartOrderSound()
+            Assert.True(WaitFor(Function() Player(lSound, "PlayerStartSound").SoundLocation = "wave/1/12s.wav"))
+            Assert.True(WaitFor(Function() Player(lSound, "PlayerStartSound").SoundLocation = "wave/1/3s.wav"))
+            Assert.True(WaitFor(Function() lSound.PlayLeftCount = 0))
+            Global.Race.My.MySettings.Default.timeReadLang = 0
+        End Sub)
     End Sub
 
 End Class

@@ -5,35 +5,67 @@ Public Class StartTests
 
     <Fact>
     Public Sub StartOpensMainWindowWithTrialRecorded()
-        Dim lMain As FormMain = Home.Main
-        Assert.True(lMain.Visible)
-        Assert.True(IO.File.Exists("race2.db"))
-        ' The database is encrypted: its first bytes are not SQLite's plain header.
-        Dim lHead(15) As Byte
-        Using lFile As IO.FileStream = IO.File.OpenRead("race2.db")
-            lFile.Read(lHead, 0, 16)
-        End Using
-        Assert.NotEqual("SQLite format 3", Text.Encoding.ASCII.GetString(lHead, 0, 15))
-        Dim lExpire As String = Query("select value from m_param where key = 'ExpireDate'").Rows(0)(0).ToString
-        Assert.True(Date.ParseExact(lExpire, "yyyyMMdd", Nothing) > Date.Today)
-        Assert.Equal(FormMain.mLicense.GetSID(), Query("select value from m_param where key = 'SID'").Rows(0)(0).ToString)
+        OnUi(Sub()
+            Dim lMain As FormMain = Home.Main
+            ' Load ran past the licence checks: the title has the track name and the clock runs.
+            Assert.EndsWith(Global.Race.My.MySettings.Default.trackName, lMain.Text)
+            Assert.True(lMain.TimerUpdateClock.Enabled)
+            Assert.True(IO.File.Exists("race2.db"))
+            ' The database is encrypted: its first bytes are not SQLite's plain header.
+            Dim lHead(15) As Byte
+            Using lFile As IO.FileStream = IO.File.OpenRead("race2.db")
+                lFile.Read(lHead, 0, 16)
+            End Using
+            Assert.NotEqual("SQLite format 3", Text.Encoding.ASCII.GetString(lHead, 0, 15))
+            Dim lExpire As String = Query("select value from m_param where key = 'ExpireDate'").Rows(0)(0).ToString
+            Assert.True(Date.ParseExact(lExpire, "yyyyMMdd", Nothing) > Date.Today)
+            Assert.Equal(FormMain.mLicense.GetSID(), Query("select value from m_param where key = 'SID'").Rows(0)(0).ToString)
+        End Sub)
     End Sub
 
     <Fact>
     Public Sub LicenceRefusesPastExpiryAndOtherAccount()
-        Dim lMain As FormMain = Home.Main
-        Dim lExpire As String = Query("select value from m_param where key = 'ExpireDate'").Rows(0)(0).ToString
-        Dim lSid As String = Query("select value from m_param where key = 'SID'").Rows(0)(0).ToString
-        Try
-            Query("update m_param set value = @p0 where key = 'ExpireDate'", Date.Today.AddDays(-1).ToString("yyyyMMdd"))
-            Assert.False(FormMain.mLicense.ChkExpireDate())
-            Query("update m_param set value = @p0 where key = 'SID'", "S-1-5-21-1-2-3")
-            Assert.False(FormMain.mLicense.ChkSID())
-        Finally
-            Query("update m_param set value = @p0 where key = 'ExpireDate'", lExpire)
-            Query("update m_param set value = @p0 where key = 'SID'", lSid)
-        End Try
-        Assert.True(FormMain.mLicense.ChkSID())
+        OnUi(Sub()
+            Dim lMain As FormMain = Home.Main
+            Dim lExpire As String = Query("select value from m_param where key = 'ExpireDate'").Rows(0)(0).ToString
+            Dim lSid As String = Query("select value from m_param where key = 'SID'").Rows(0)(0).ToString
+            Try
+                Query("update m_param set value = @p0 where key = 'ExpireDate'", Date.Today.AddDays(-1).ToString("yyyyMMdd"))
+                Assert.False(FormMain.mLicense.ChkExpireDate())
+                Query("update m_param set value = @p0 where key = 'SID'", "S-1-5-21-1-2-3")
+                Assert.False(FormMain.mLicense.ChkSID())
+            Finally
+                Query("update m_param set value = @p0 where key = 'ExpireDate'", lExpire)
+                Query("update m_param set value = @p0 where key = 'SID'", lSid)
+            End Try
+            Assert.True(FormMain.mLicense.ChkSID())
+        End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ConfigKeepsItsSettingsAndRefusesAnEmptyTrackName()
+        OnUi(Sub()
+            Dim lMain As FormMain = Home.Main
+            Dim lConfig As FormConfig = Forms.FormConfig
+            CallPrivate(lConfig, "FormConfig_Activated")
+            Dim lTrack As String = Global.Race.My.MySettings.Default.trackName
+            lConfig.TextBoxTrackName.Text = ""
+            CallPrivate(lConfig, "ButtonOK_Click")
+            Assert.Equal(lTrack, Global.Race.My.MySettings.Default.trackName)
+
+            lConfig.TextBoxTrackName.Text = "Test Circuit"
+            lConfig.TextBoxMinLap.Text = "9"
+            lConfig.ComboBoxSoundRaceStart.SelectedIndex = 2
+            lConfig.RadioButtonSFFrontOfGrid.Checked = True
+            CallPrivate(lConfig, "ButtonOK_Click")
+            lConfig.TextBoxTrackName.Text = ""
+            CallPrivate(lConfig, "FormConfig_Activated")
+            Assert.Equal("Test Circuit", lConfig.TextBoxTrackName.Text)
+            Assert.Equal("9", lConfig.TextBoxMinLap.Text)
+            Assert.Equal(2, lConfig.ComboBoxSoundRaceStart.SelectedIndex)
+            Assert.True(Global.Race.My.MySettings.Default.ignoreFirstLapWhenFlagStart)
+            Global.Race.My.MySettings.Default.ignoreFirstLapWhenFlagStart = False
+        End Sub)
     End Sub
 
 End Class

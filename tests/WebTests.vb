@@ -9,7 +9,7 @@ Public Class WebTests
     Private ReadOnly mFolder As String = IO.Path.Combine(IO.Path.GetTempPath(), "race-web-" & Guid.NewGuid.ToString("N"))
 
     Public Sub New()
-        Dim lMain As FormMain = Home.Main
+        OnUi(Sub() Assert.NotNull(Home.Main))
         Dim lExe As String = IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../stubs/WebStandIn/bin/Release/net48/WebStandIn.exe"))
         Dim lPort As Integer = New Random().Next(20000, 30000)
         mServer = Process.Start(New ProcessStartInfo("mono", """" & lExe & """ " & lPort.ToString & " " & mFolder) With {.UseShellExecute = False, .RedirectStandardError = True})
@@ -29,39 +29,47 @@ Public Class WebTests
 
     <Fact>
     Public Sub LicenceRegistrationIsRefusedAndChangesNothing()
-        Dim lBefore As DataTable = Query("select key, value from m_param order by key")
-        Assert.Equal(1, FormMain.mLicense.LicecseRegistPost("PASS-1234"))
-        Assert.True(Received("licence.timing-service.example_race2.php.log", "pass_code=PASS-1234"))
-        Dim lAfter As DataTable = Query("select key, value from m_param order by key")
-        Assert.Equal(lBefore.Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString & "=" & r(1).ToString),
-                     lAfter.Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString & "=" & r(1).ToString))
+        OnUi(Sub()
+            Dim lBefore As DataTable = Query("select key, value from m_param order by key")
+            Forms.DialogAbout.TextBoxPassCode.Text = "PASS-1234"
+            CallPrivate(Forms.DialogAbout, "ButtonRegist_Click")
+            Assert.Equal(Global.Race.My.Resources.AboutLicenseRes1, Forms.DialogAbout.LabelResult.Text)
+            Assert.True(Received("licence.timing-service.example_race2.php.log", "pass_code=PASS-1234"))
+            Dim lAfter As DataTable = Query("select key, value from m_param order by key")
+            Assert.Equal(lBefore.Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString & "=" & r(1).ToString),
+                         lAfter.Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString & "=" & r(1).ToString))
+        End Sub)
     End Sub
 
     <Fact>
     Public Sub StatusAndLapPostsReachTheirServers()
-        Dim lLogger As New CLogger(FormMain.mLicense, FormMain.con, CLogger.AppCodeType.Race)
-        Assert.True(lLogger.PostPGStatus("PG", "END"))
-        Assert.True(Received("log.timing-service.example_pg_status.php.log", "pg_status=PG"))
-        Assert.True(Received("log.timing-service.example_pg_status.php.log", "memo=END"))
-        Dim lDaemon As New CLapDaemon()
-        lDaemon.PutLapDataD(77, "3000001", 36000000, 30500, 1, 30500, 0)
-        lDaemon.PutLapDataH(77, "3000001", 35969500, 30500, 1, 30500, 1)
-        Assert.True(Received("lapd.timing-service.example_reciveD.php.log", "sessionId=77&tpNum=3000001"))
-        Assert.True(Received("lapd.timing-service.example_reciveH.php.log", "sessionId=77&tpNum=3000001"))
+        OnUi(Sub()
+            Dim lLogger As New CLogger(FormMain.mLicense, FormMain.con, CLogger.AppCodeType.Race)
+            Assert.True(lLogger.PostPGStatus("PG", "END"))
+            Assert.True(Received("log.timing-service.example_pg_status.php.log", "pg_status=PG"))
+            Assert.True(Received("log.timing-service.example_pg_status.php.log", "memo=END"))
+            Dim lDaemon As New CLapDaemon()
+            lDaemon.PutLapDataD(77, "3000001", 36000000, 30500, 1, 30500, 0)
+            lDaemon.PutLapDataH(77, "3000001", 35969500, 30500, 1, 30500, 1)
+            Assert.True(Received("lapd.timing-service.example_reciveD.php.log", "sessionId=77&tpNum=3000001"))
+            Assert.True(Received("lapd.timing-service.example_reciveH.php.log", "sessionId=77&tpNum=3000001"))
+        End Sub)
     End Sub
 
     <Fact>
     Public Sub LiveResultsAreUploadedAndDeleted()
-        Dim lCsv As String = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(CLiveRace).Assembly.Location), "csv", "0098")
-        IO.Directory.CreateDirectory(IO.Path.Combine(lCsv, "1"))
-        IO.File.WriteAllText(IO.Path.Combine(lCsv, "classInfo.txt"), "#Class Info File" & vbTab & "v" & vbCrLf & "Junior" & vbTab & "1" & vbCrLf)
-        IO.File.WriteAllText(IO.Path.Combine(lCsv, "eventInfo.txt"), "#Event Info File" & vbCrLf)
-        IO.File.WriteAllText(IO.Path.Combine(lCsv, "1", "QF1_Heat1.csv"), "P1,1,Driver 1,5" & vbCrLf)
-        Dim lRace As New CLiveRace()
-        Assert.True(lRace.SendRaceResult("0098"))
-        Assert.Equal("P1,1,Driver 1,5" & vbCrLf, IO.File.ReadAllText(IO.Path.Combine(mFolder, "live", "0098", "1", "QF1_Heat1.csv")))
-        Assert.True(lRace.DeleteResult("0098"))
-        Assert.False(IO.Directory.Exists(IO.Path.Combine(mFolder, "live", "0098")))
+        OnUi(Sub()
+            Dim lCsv As String = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(CLiveRace).Assembly.Location), "csv", "0098")
+            IO.Directory.CreateDirectory(IO.Path.Combine(lCsv, "1"))
+            IO.File.WriteAllText(IO.Path.Combine(lCsv, "classInfo.txt"), "#Class Info File" & vbTab & "v" & vbCrLf & "Junior" & vbTab & "1" & vbCrLf)
+            IO.File.WriteAllText(IO.Path.Combine(lCsv, "eventInfo.txt"), "#Event Info File" & vbCrLf)
+            IO.File.WriteAllText(IO.Path.Combine(lCsv, "1", "QF1_Heat1.csv"), "P1,1,Driver 1,5" & vbCrLf)
+            Dim lRace As New CLiveRace()
+            Assert.True(lRace.SendRaceResult("0098"))
+            Assert.Equal("P1,1,Driver 1,5" & vbCrLf, IO.File.ReadAllText(IO.Path.Combine(mFolder, "live", "0098", "1", "QF1_Heat1.csv")))
+            Assert.True(lRace.DeleteResult("0098"))
+            Assert.False(IO.Directory.Exists(IO.Path.Combine(mFolder, "live", "0098")))
+        End Sub)
     End Sub
 
 End Class
