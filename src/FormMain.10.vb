@@ -48,7 +48,7 @@ Partial Public Class FormMain
             .Columns("Pos").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
             .Columns("Name").Width = 200
             .Columns("id").Visible = False
-            .Columns("TpNo").Visible = False
+            .Columns("TPNo").Visible = False
             .Columns("Team").Width = 150
             .Columns("Total1").Width = 50
             .Columns("Total1").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight

@@ -389,7 +389,7 @@ Partial Public Class FormMain
             .Columns.Item("Pos").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
             .Columns.Item("Name").Width = 200
             .Columns.Item("id").Visible = False
-            .Columns.Item("TpNo").Visible = False
+            .Columns.Item("TPNo").Visible = False
             .Columns.Item("Team").Width = 150
 
             ' The grid has exactly ten Total, Point and valid_point columns. A round count above
