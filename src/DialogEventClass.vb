@@ -55,6 +55,11 @@ Public Class DialogEventClass
             TextBoxClassName.Focus()
             Return
         End If
+        ' The point orders count that many QF rounds, so they need a point number.
+        If ComboBoxFinalGridOrder.SelectedIndex >= 2 And ComboBoxQFPointNumber.SelectedIndex < 0 Then
+            ComboBoxQFPointNumber.Focus()
+            Return
+        End If
 
         With mClass
             .ClassName = TextBoxClassName.Text

@@ -74,6 +74,9 @@ Public Class EventTests
             Forms.DialogEventClass.TextBoxQFDrivers.Text = "8"
             Forms.DialogEventClass.ComboBoxQFRaceType.SelectedIndex = 1
             Forms.DialogEventClass.ComboBoxFinalGridOrder.SelectedIndex = 3
+            Forms.DialogEventClass.ComboBoxQFPointNumber.SelectedIndex = -1
+            CallPrivate(Forms.DialogEventClass, "OK_Button_Click")
+            Assert.Equal(CRaceClass.GridOrder.LapAndTime, lClass.FinalGridOrder)
             Forms.DialogEventClass.ComboBoxQFPointNumber.SelectedIndex = 1
             CallPrivate(Forms.DialogEventClass, "OK_Button_Click")
             lClass.Update(FormMain.con)
