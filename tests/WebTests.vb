@@ -72,4 +72,12 @@ Public Class WebTests
         End Sub)
     End Sub
 
+    <Fact>
+    Public Sub WebEntryOpenSendsTheEventInfo()
+        OnUi(Sub()
+            CallPrivate(Forms.FormEvent, "ButtonEntryOpen_Click")
+            Assert.Contains("&eventId=1&eventName=test event name&", IO.File.ReadAllText(IO.Path.Combine(mFolder, "entry", "1.txt")))
+        End Sub)
+    End Sub
+
 End Class
