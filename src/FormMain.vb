@@ -81,6 +81,9 @@ Partial Public Class FormMain
         ' exits with code 0 before opening the database or the serial port.
         If PrevInstance() Then
             MessageBox.Show(My.Resources.MainString3)
+            ' Mono keeps the closed message box as this form's owned form and finalizes both at exit,
+            ' this form's fonts first, so the box's finalizer throws; disposed here, the exit code stays 0.
+            Me.Dispose()
             Environment.Exit(0)
             bContinue = False
         End If
