@@ -28,6 +28,9 @@ Friend Module Home
         Next
     End Sub
 
+    ''' <summary>The track name FormMain_Load put in the title, as Config may change it later.</summary>
+    Public Property TrackNameAtStart As String
+
     Public ReadOnly Property Forms As Global.Race.My.MyProject.MyForms
         Get
             Return Global.Race.My.MyProject.Forms
@@ -86,6 +89,7 @@ Friend Module Home
                 Environment.SetEnvironmentVariable("ALSA_CONFIG_PATH", "/usr/share/alsa/alsa.conf:" & IO.Path.Combine(lDir, "alsa.conf"))
                 Forms.FormMain.Show()
                 Windows.Forms.Application.DoEvents()
+                TrackNameAtStart = Global.Race.My.MySettings.Default.trackName
             End If
             Return Forms.FormMain
         End Get

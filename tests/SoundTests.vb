@@ -12,9 +12,14 @@ Public Class SoundTests
     Public Sub LapTimeIsReadAsSecondsDigitThenTenths()
         OnUi(Sub()
             Dim lMain As FormMain = Home.Main
+            Dim lLang As Integer = Global.Race.My.MySettings.Default.timeReadLang
             Global.Race.My.MySettings.Default.timeReadLang = 0
             Dim lTimeSound As New CTimeSound()
-            CallPrivate(lTimeSound, "PlaySound", "83.456")
+            Try
+                CallPrivate(lTimeSound, "PlaySound", "83.456")
+            Finally
+                Global.Race.My.MySettings.Default.timeReadLang = lLang
+            End Try
             Dim lClip() As Byte = CType(Player(lTimeSound, "PlayerCommon").Stream, IO.MemoryStream).ToArray()
             Dim lSeconds() As Byte = IO.File.ReadAllBytes("wave/0/jihou_3byou_01.wav")
             Dim lTenths() As Byte = IO.File.ReadAllBytes("wave/0/num004_01.wav")
@@ -29,16 +34,23 @@ Public Class SoundTests
     Public Sub StartOrderCallsFollowTheQueue()
         OnUi(Sub()
             Dim lMain As FormMain = Home.Main
-            Global.Race.My.MySettings.Default.timeReadLang = 1
-            Global.Race.My.MySettings.Default.startCallGap = 1
-            Dim lSound As New CStartSound()
-            lSound.SetSoundQ("12")
-            lSound.SetSoundQ("3")
-            lSound.PlayStartOrderSound()
-            Assert.True(WaitFor(Function() Player(lSound, "PlayerStartSound").SoundLocation = "wave/1/12s.wav"))
-            Assert.True(WaitFor(Function() Player(lSound, "PlayerStartSound").SoundLocation = "wave/1/3s.wav"))
-            Assert.True(WaitFor(Function() lSound.PlayLeftCount = 0))
-            Global.Race.My.MySettings.Default.timeReadLang = 0
+            Dim lSettings As Global.Race.My.MySettings = Global.Race.My.MySettings.Default
+            Dim lLang As Integer = lSettings.timeReadLang
+            Dim lGap As Double = lSettings.startCallGap
+            Try
+                lSettings.timeReadLang = 1
+                lSettings.startCallGap = 1
+                Dim lSound As New CStartSound()
+                lSound.SetSoundQ("12")
+                lSound.SetSoundQ("3")
+                lSound.PlayStartOrderSound()
+                Assert.True(WaitFor(Function() Player(lSound, "PlayerStartSound").SoundLocation = "wave/1/12s.wav"))
+                Assert.True(WaitFor(Function() Player(lSound, "PlayerStartSound").SoundLocation = "wave/1/3s.wav"))
+                Assert.True(WaitFor(Function() lSound.PlayLeftCount = 0))
+            Finally
+                lSettings.timeReadLang = lLang
+                lSettings.startCallGap = lGap
+            End Try
         End Sub)
     End Sub
 

@@ -8,7 +8,7 @@ Public Class StartTests
         OnUi(Sub()
             Dim lMain As FormMain = Home.Main
             ' Load ran past the licence checks: the title has the track name and the clock runs.
-            Assert.EndsWith(Global.Race.My.MySettings.Default.trackName, lMain.Text)
+            Assert.EndsWith("  " & TrackNameAtStart, lMain.Text)
             Assert.True(lMain.TimerUpdateClock.Enabled)
             Assert.True(IO.File.Exists("race2.db"))
             ' The database is encrypted: its first bytes are not SQLite's plain header.
@@ -46,25 +46,34 @@ Public Class StartTests
     Public Sub ConfigKeepsItsSettingsAndRefusesAnEmptyTrackName()
         OnUi(Sub()
             Dim lMain As FormMain = Home.Main
+            Dim lSettings As Global.Race.My.MySettings = Global.Race.My.MySettings.Default
+            Dim lBefore As Dictionary(Of String, Object) = lSettings.Properties.Cast(Of Configuration.SettingsProperty).ToDictionary(Function(p) p.Name, Function(p) lSettings(p.Name))
             Dim lConfig As FormConfig = Forms.FormConfig
-            CallPrivate(lConfig, "FormConfig_Activated")
-            Dim lTrack As String = Global.Race.My.MySettings.Default.trackName
-            lConfig.TextBoxTrackName.Text = ""
-            CallPrivate(lConfig, "ButtonOK_Click")
-            Assert.Equal(lTrack, Global.Race.My.MySettings.Default.trackName)
+            Try
+                CallPrivate(lConfig, "FormConfig_Activated")
+                Dim lTrack As String = lSettings.trackName
+                lConfig.TextBoxTrackName.Text = ""
+                CallPrivate(lConfig, "ButtonOK_Click")
+                Assert.Equal(lTrack, lSettings.trackName)
 
-            lConfig.TextBoxTrackName.Text = "Test Circuit"
-            lConfig.TextBoxMinLap.Text = "9"
-            lConfig.ComboBoxSoundRaceStart.SelectedIndex = 2
-            lConfig.RadioButtonSFFrontOfGrid.Checked = True
-            CallPrivate(lConfig, "ButtonOK_Click")
-            lConfig.TextBoxTrackName.Text = ""
-            CallPrivate(lConfig, "FormConfig_Activated")
-            Assert.Equal("Test Circuit", lConfig.TextBoxTrackName.Text)
-            Assert.Equal("9", lConfig.TextBoxMinLap.Text)
-            Assert.Equal(2, lConfig.ComboBoxSoundRaceStart.SelectedIndex)
-            Assert.True(Global.Race.My.MySettings.Default.ignoreFirstLapWhenFlagStart)
-            Global.Race.My.MySettings.Default.ignoreFirstLapWhenFlagStart = False
+                lConfig.TextBoxTrackName.Text = "Test Circuit"
+                lConfig.TextBoxMinLap.Text = "9"
+                lConfig.ComboBoxSoundRaceStart.SelectedIndex = 2
+                lConfig.RadioButtonSFFrontOfGrid.Checked = True
+                CallPrivate(lConfig, "ButtonOK_Click")
+                lConfig.TextBoxTrackName.Text = ""
+                CallPrivate(lConfig, "FormConfig_Activated")
+                Assert.Equal("Test Circuit", lConfig.TextBoxTrackName.Text)
+                Assert.Equal("9", lConfig.TextBoxMinLap.Text)
+                Assert.Equal(2, lConfig.ComboBoxSoundRaceStart.SelectedIndex)
+                Assert.True(lSettings.ignoreFirstLapWhenFlagStart)
+            Finally
+                ' Config saved the settings: what they were goes back, in memory and saved.
+                For Each lSetting As KeyValuePair(Of String, Object) In lBefore
+                    lSettings(lSetting.Key) = lSetting.Value
+                Next
+                lSettings.Save()
+            End Try
         End Sub)
     End Sub
 
