@@ -76,6 +76,8 @@ Public Class DialogEventDriver
 
     Private Sub DialogEventDriver_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
         TextBoxClassName.Focus()
+        ' Mono's text box opens its own menu ahead of any strip; without it the strips below open.
+        TextBoxTpNo.ContextMenu = Nothing
 
         If NewFlg Then
             TextBoxTpNo.ReadOnly = False

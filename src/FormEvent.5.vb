@@ -480,13 +480,14 @@ Partial Public Class FormEvent
         DialogEventClass.InitInfo(mRaceClass)
 
         ' On OK the class is removed from the database and from ClassList, and the selection moves
-        ' to the item before it. The refresh after this block runs only on Cancel.
+        ' to the item before it (the first item when the first was deleted, none when none is left).
+        ' The refresh after this block runs only on Cancel.
         If MessageBox.Show(mRaceClass.ClassName & "を削除しますか？", "", MessageBoxButtons.OKCancel) = Windows.Forms.DialogResult.OK Then
             mRaceClass.Delete(FormMain.con)
             FormMain.mEvent.ClassList.Remove(mRaceClass)
             UpdateClassInfo()
             UpdateClassComboBox()
-            ComboBoxClass.SelectedIndex = index - 1
+            ComboBoxClass.SelectedIndex = Math.Min(Math.Max(index - 1, 0), ComboBoxClass.Items.Count - 1)
             FormMain.mEvent.FindByID(FormMain.mEvent.EventID)
             Exit Sub
         End If
