@@ -37,7 +37,8 @@ Public Class CTimeSound
     End Sub
 
     ''' <summary>
-    ''' pass.wav is loaded once here. If the file is absent at construction, IsLoadCompleted
+    ''' pass.wav is loaded here, and again before each play (Mono's SoundPlayer sounds a loaded
+    ''' file on its first play only). If the file is absent at construction, IsLoadCompleted
     ''' stays False and the pass sound never plays.
     ''' </summary>
     Private Sub LoadSoundFile()
@@ -65,6 +66,8 @@ Public Class CTimeSound
     Public Sub PlayPassSoundT()
         _NowPlay = True
         If PlayerPass.IsLoadCompleted Then
+            PlayerPass.SoundLocation = PlayerPass.SoundLocation
+            PlayerPass.Load()
             PlayerPass.PlaySync()
         End If
         _NowPlay = False
