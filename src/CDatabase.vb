@@ -129,6 +129,21 @@ Public Class CDatabase
 
     End Sub
 
+    ''' <summary>
+    ''' Errors are swallowed. ROLLBACK with no open transaction fails without effect.
+    ''' </summary>
+    Public Sub TrRollback()
+
+        Try
+            Command = _connection.CreateCommand
+            Command.CommandText = "ROLLBACK"
+            Command.ExecuteNonQuery()
+            Command.Dispose()
+        Catch ex As Exception
+        End Try
+
+    End Sub
+
     Private Sub CreateTables()
 
         '-- Create tables
@@ -710,10 +725,11 @@ Public Class CDatabase
 
         Me.TrStart()
         Command = Me.Connection.CreateCommand
-        Command.CommandText = "delete from session_h where class_id =" & pRaceIdent.ClassID.ToString _
+        Command.CommandText = "delete from session_h where event_id = @event_id and class_id =" & pRaceIdent.ClassID.ToString _
             & " and round_cd =" & CInt(pRaceIdent.RoundCD).ToString _
             & " and round_num =" & pRaceIdent.RoundNum.ToString _
             & " and heat =@heat"
+        Command.Parameters.AddWithValue("@event_id", pRaceIdent.EventID)
         Command.Parameters.AddWithValue("@heat", pRaceIdent.HeatName)
         Command.ExecuteNonQuery()
         Command.Dispose()
@@ -800,6 +816,8 @@ Public Class CDatabase
             pDriverName = pTPN   ' Not registered TPN
             pHide = False
         End If
+        DataReader.Close()
+        Command.Dispose()
 
     End Sub
 
@@ -842,6 +860,8 @@ Public Class CDatabase
         Else
             pDriverName = pTPN   ' Not registered TPN
         End If
+        DataReader.Close()
+        Command.Dispose()
 
     End Sub
 
@@ -929,6 +949,8 @@ Public Class CDatabase
                     Else
                         LAveTime = "999.999"
                     End If
+                    ' A session with no header row has nothing to report.
+                    If dt.Rows.Count = 0 Then Return retVal + vbCrLf
 
                     retVal = _
                         "TP Num: #" + dt.Rows(0)("TPNum").ToString + vbCrLf + _

@@ -1,4 +1,4 @@
-''' <summary>
+﻿''' <summary>
 ''' Tag reader on a serial port. Passings arrive as fixed binary frames, and race time is measured
 ''' on the PC clock from the moment of the start.
 ''' </summary>
@@ -64,8 +64,9 @@ Public Class CDecoderICTag
                         If readByte(0) = &HB Then
 
                             ' Repeat reads of the same tag are dropped here, before anything is
-                            ' logged or queued.
-                            If ChkPassTime(BitConverter.ToString(serialNumByte), BitConverter.ToInt32(passTimeBytes, 0)) Then
+                            ' logged or queued. A time out of range goes on to be logged as an
+                            ' error and is not kept as the tag's last time.
+                            If Math.Abs(BitConverter.ToInt32(passTimeBytes, 0)) >= 214748364 OrElse ChkPassTime(BitConverter.ToString(serialNumByte), BitConverter.ToInt32(passTimeBytes, 0)) Then
 
                                 ' 通過時刻のチェック（不良データ対策）
                                 WriteRawDataFile(BitConverter.ToString(readByte) & " " & BitConverter.ToString(serialNumByte) _

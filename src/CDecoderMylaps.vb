@@ -174,7 +174,10 @@ Public Class CDecoderMylaps
         ' The init sequences run before the DataReceived handler is attached, so their own
         ' SerialRead calls receive the replies.
         If My.Settings.rc2Mode = True Then
-            InitRc2CmdSend()
+            If Not InitRc2CmdSend() Then
+                SerialPortDecoder.Close()
+                Return False
+            End If
         End If
 
         If My.Settings.iLapMode = True Then
@@ -307,7 +310,7 @@ ExitLoop:
 
             tmp = SerialRead()
             WriteDebugLog(tmp)
-            If tmp.Substring(1, 1) = "*" Then
+            If tmp.Length < 2 OrElse tmp.Substring(1, 1) = "*" Then
                 MessageBox.Show("decoder not connect 371", "info", MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
                 Return False
             ElseIf tmp.Substring(0, 1) = "@" Then
@@ -332,7 +335,7 @@ ExitLoop:
 
             tmp = SerialRead()
             WriteDebugLog(tmp)
-            If tmp.Substring(1, 1) = "*" Then
+            If tmp.Length < 2 OrElse tmp.Substring(1, 1) = "*" Then
                 MessageBox.Show("decoder not connect 372", "info", MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
                 Return False
             ElseIf tmp.Substring(0, 1) = "@" Then
@@ -356,7 +359,7 @@ ExitLoop:
 
             tmp = SerialRead()
             WriteDebugLog(tmp)
-            If tmp.Substring(1, 1) = "*" Then
+            If tmp.Length < 2 OrElse tmp.Substring(1, 1) = "*" Then
                 MessageBox.Show("decoder not connect 9", "info", MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
                 Return False
             ElseIf tmp.Substring(1, 1) = "$" AndAlso tmp.Split(vbTab)(3) = "9" Then
@@ -378,7 +381,7 @@ ExitLoop:
 
             tmp = SerialRead()
             WriteDebugLog(tmp)
-            If tmp.Substring(1, 1) = "*" Then
+            If tmp.Length < 2 OrElse tmp.Substring(1, 1) = "*" Then
                 MessageBox.Show("decoder not connect get ver", "info", MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
                 Return False
             ElseIf tmp.Substring(1, 1) = "$" Then
@@ -405,6 +408,10 @@ ExitLoop:
 
         'stop get time command timer
         TimerSentGetTimeCmd.Stop()
+
+        'stop processing for status and time queues
+        TimerStatusDataProcess.Stop()
+        TimerTimeDataProcess.Stop()
 
         'stop processing for watchdog queue
         TimerWatchDog.Stop()

@@ -129,12 +129,13 @@ Public Class CDecoderMylapsLAN
 
     ''' <summary>
     ''' Spaces become tabs so every field splits on one separator. The character at index 1 selects
-    ''' the record type. A line under two characters, or with fewer fields than its type reads,
-    ''' throws, and that exception ends ReceiveData.
+    ''' the record type. A line under two characters is skipped. A line with fewer fields than its
+    ''' type reads throws, and that exception ends ReceiveData.
     ''' </summary>
     Private Sub EnqueueData(tmpStr As String)
 
         tmpStr = tmpStr.Replace(" ", Chr(9))
+        If tmpStr.Length < 2 Then Return
 
         If tmpStr.Substring(1, 1) = "@" Then
             ' 通過データ
@@ -222,9 +223,11 @@ Public Class CDecoderMylapsLAN
         PassDataQClear()
 
         ' A second call while running keeps the existing threads and still returns True. The
-        ' passing queue above is cleared either way.
+        ' passing queue above is cleared either way. Once the receive thread has ended on an
+        ' error, what is left is closed and the connection is made again.
         If _portOpen Then
-            Return True
+            If receiveThread.IsAlive Then Return True
+            SerialClose()
         End If
 
         _portOpen = True

@@ -233,6 +233,7 @@ Public Class CDecoder_Base
     Protected decoderStartTimeSet As Boolean = False
     'myLaps raw data file
     Protected rawDataFileLock As Object = New Object()
+    Protected lapLock As Object = New Object()
     Protected rawDataFileName As String
     Protected endMarker As String = Environment.NewLine
     Protected exceptionLogFileName As String
@@ -316,25 +317,29 @@ Public Class CDecoder_Base
                             PassDataQClear()
                         Loop
                     Case CDecoder_Base.RaceStatusType.rsStart, CDecoder_Base.RaceStatusType.rsFinish
-                        Do While PassDataQ.Count > 0
-                            PassDataQ.TryDequeue(dmy)
-                            ldat = dmy
-                            SetPassData(ldat.ReciveDateTime.ToString("yyyy-MM-dd HH:mm:ss.fff") _
-                                        , ldat.TransponderNumber _
-                                        , ldat.TimeInSeconds _
-                                        , ldat.NumberOfHit _
-                                        , ldat.SignalStrength _
-                                        , EventID _
-                                        , ClassId _
-                                        , _roundCd _
-                                        , _roundNum _
-                                        , HeatName)
-                        Loop
+                        ' Laps are changed under lapLock, as RaceStart, RaceStop and the timeout
+                        ' checks change them on other threads.
+                        SyncLock lapLock
+                            Do While PassDataQ.Count > 0
+                                If Not PassDataQ.TryDequeue(dmy) Then Exit Do
+                                ldat = dmy
+                                SetPassData(ldat.ReciveDateTime.ToString("yyyy-MM-dd HH:mm:ss.fff") _
+                                            , ldat.TransponderNumber _
+                                            , ldat.TimeInSeconds _
+                                            , ldat.NumberOfHit _
+                                            , ldat.SignalStrength _
+                                            , EventID _
+                                            , ClassId _
+                                            , _roundCd _
+                                            , _roundNum _
+                                            , HeatName)
+                            Loop
+                        End SyncLock
                     ' In transponder check mode, passings go to TPCheckQ unprocessed. No laps,
                     ' sessions or database rows are created.
                     Case CDecoder_Base.RaceStatusType.rsCheck
                         Do While PassDataQ.Count > 0
-                            PassDataQ.TryDequeue(dmy)
+                            If Not PassDataQ.TryDequeue(dmy) Then Exit Do
                             TPCheckQ.Enqueue(dmy)
                         Loop
                 End Select
@@ -384,8 +389,10 @@ Public Class CDecoder_Base
         ' Lap state and the raw queues are reset before the status becomes rsStart at the end of
         ' this method. Until then the worker keeps discarding passings, so no passing from an
         ' earlier race is applied to the new one.
-        LapDatas.Clear()
-        _nowLaps = 0
+        SyncLock lapLock
+            LapDatas.Clear()
+            _nowLaps = 0
+        End SyncLock
         'Clear Queue and Start other timers
         PassDataQClear()
         TimeDataQMylapsClear()
@@ -447,36 +454,38 @@ Public Class CDecoder_Base
         Dim i As Integer
         Dim lcnt As Integer = 0
 
-        For i = 0 To LapDatas.Count - 1
-            item = LapDatas(i)
-            If (pNowTime - item.lastPassTime) > My.Settings.lapMax * 1000 Then
-                lcnt += 1
-                ' タイムアウト処理（まだ、破棄されていない場合のみ）
-                ' （1）データベース更新
-                If item.lastPassTime <> 0 Then
-                    item.runFlg = 0 'Stop timer
-                    mDB.TrStart()
-                    mDB.UpdateSessionH(item)
-                    mDB.TrCommit()
-                    ' Only practice clears lastPassTime. In race modes the entry stays open and
-                    ' its header is updated again on every later call that finds it timed out.
-                    If _raceMode = RaceModeType.Practice Then
-                        ' （2）メールを送る（再送信を使用するため、E_Mail_Send_Queue にセットする。）
-                        If My.Settings.lapMail Then
-                            mMailSender.SetMailQ(item.sessionID)
+        SyncLock lapLock
+            For i = 0 To LapDatas.Count - 1
+                item = LapDatas(i)
+                If (pNowTime - item.lastPassTime) > My.Settings.lapMax * 1000 Then
+                    lcnt += 1
+                    ' タイムアウト処理（まだ、破棄されていない場合のみ）
+                    ' （1）データベース更新
+                    If item.lastPassTime <> 0 Then
+                        item.runFlg = 0 'Stop timer
+                        mDB.TrStart()
+                        mDB.UpdateSessionH(item)
+                        mDB.TrCommit()
+                        ' Only practice clears lastPassTime. In race modes the entry stays open and
+                        ' its header is updated again on every later call that finds it timed out.
+                        If _raceMode = RaceModeType.Practice Then
+                            ' （2）メールを送る（再送信を使用するため、E_Mail_Send_Queue にセットする。）
+                            If My.Settings.lapMail Then
+                                mMailSender.SetMailQ(item.sessionID)
+                            End If
+                            ' （3）ラップデーモンへデータを渡す
+                            If My.Settings.enableLapD = True Then
+                                With item
+                                    mLapD.PutLapDataH(.sessionID, .TPNum, .sessionStartTime, .sessionTime, .laps, .bestLap, .bestLapAt)
+                                End With
+                            End If
+                            item.lastPassTime = 0
                         End If
-                        ' （3）ラップデーモンへデータを渡す
-                        If My.Settings.enableLapD = True Then
-                            With item
-                                mLapD.PutLapDataH(.sessionID, .TPNum, .sessionStartTime, .sessionTime, .laps, .bestLap, .bestLapAt)
-                            End With
-                        End If
-                        item.lastPassTime = 0
+                        _dirtyFlg = True
                     End If
-                    _dirtyFlg = True
                 End If
-            End If
-        Next
+            Next
+        End SyncLock
         Return lcnt
     End Function
     ''' <summary>
@@ -487,30 +496,32 @@ Public Class CDecoder_Base
         Dim item As LapData
         Dim i As Integer
 
-        For i = 0 To LapDatas.Count - 1
-            item = LapDatas(i)
-            ' タイムアウト処理（まだ、破棄されていない場合のみ）
-            ' （1）データベース更新
-            If item.lastPassTime <> 0 Then
-                item.runFlg = 0 'Stop timer
-                mDB.TrStart()
-                mDB.UpdateSessionH(item)
-                mDB.TrCommit()
+        SyncLock lapLock
+            For i = 0 To LapDatas.Count - 1
+                item = LapDatas(i)
+                ' タイムアウト処理（まだ、破棄されていない場合のみ）
+                ' （1）データベース更新
+                If item.lastPassTime <> 0 Then
+                    item.runFlg = 0 'Stop timer
+                    mDB.TrStart()
+                    mDB.UpdateSessionH(item)
+                    mDB.TrCommit()
 
-                ' （2）メールを送る（再送信を使用するため、E_Mail_Send_Queue にセットする。）
-                If My.Settings.lapMail Then
-                    mMailSender.SetMailQ(item.sessionID)
+                    ' （2）メールを送る（再送信を使用するため、E_Mail_Send_Queue にセットする。）
+                    If My.Settings.lapMail Then
+                        mMailSender.SetMailQ(item.sessionID)
+                    End If
+                    ' （3）ラップデーモンへデータを渡す
+                    If My.Settings.enableLapD = True Then
+                        With item
+                            mLapD.PutLapDataH(.sessionID, .TPNum, .sessionStartTime, .sessionTime, .laps, .bestLap, .bestLapAt)
+                        End With
+                    End If
+                    ' 値クリア（（1）～（無限ループ防止（deleteFlgではなく、last_pass_time を０クリアする））
+                    item.lastPassTime = 0
                 End If
-                ' （3）ラップデーモンへデータを渡す
-                If My.Settings.enableLapD = True Then
-                    With item
-                        mLapD.PutLapDataH(.sessionID, .TPNum, .sessionStartTime, .sessionTime, .laps, .bestLap, .bestLapAt)
-                    End With
-                End If
-                ' 値クリア（（1）～（無限ループ防止（deleteFlgではなく、last_pass_time を０クリアする））
-                item.lastPassTime = 0
-            End If
-        Next
+            Next
+        End SyncLock
     End Sub
 
     'Sound Play
@@ -608,288 +619,294 @@ Public Class CDecoder_Base
 
         ' Save to database
         mDB.TrStart()
+        Try
 
-        'Get Laps infomation by Passing TP.
-        TPNumToFind = pTPnum
-        ' FindTP compares against TPNumToFind, so that field must be set before each Find.
-        lLapData = LapDatas.Find(AddressOf FindTP)
+            'Get Laps infomation by Passing TP.
+            TPNumToFind = pTPnum
+            ' FindTP compares against TPNumToFind, so that field must be set before each Find.
+            lLapData = LapDatas.Find(AddressOf FindTP)
 
-        If lLapData Is Nothing Then
-            lLapData = New LapData
-            lLapData.TPNum = pTPnum
-            lLapData.eventID = pEventID
-            lLapData.classID = pClassID
-            lLapData.roundCd = pRoundCD
-            lLapData.roundNum = pRoundNum
-            lLapData.heatName = pHeatName
-            LapDatas.Add(lLapData)
-        End If
-
-        ' In Endurance and LAP modes, passings of a finished transponder (goalFlg 1) are ignored.
-        ' Practice never stops accepting them.
-        If _raceMode = RaceModeType.Practice Or lLapData.goalFlg = 0 Then
-
-            'Start timer
-            lLapData.runFlg = 1
-
-            ' In practice, a gap longer than lapMax seconds closes the old session. Clearing
-            ' lastPassTime then makes this same passing open a new session below.
-            If _raceMode = RaceModeType.Practice Then
-                'delete over timeout laps
-                If (pPassTime - lLapData.lastPassTime) > My.Settings.lapMax * 1000 Then
-                    ' A lastPassTime of 0 marks a session that is closed or not yet started, so
-                    ' there is nothing to close.
-                    If lLapData.lastPassTime <> 0 Then
-                        lLapData.runFlg = 0  ' Stop timer
-                        mDB.UpdateSessionH(lLapData)
-                        ' （2）メールを送る（再送信を使用するため、E_Mail_Send_Queue にセットする。）
-                        If My.Settings.lapMail Then
-                            mMailSender.SetMailQ(lLapData.sessionID)
-                        End If
-                        ' （3）ラップデーモンへデータを渡す
-                        If My.Settings.enableLapD = True Then
-                            With lLapData
-                                mLapD.PutLapDataH(.sessionID, .TPNum, .sessionStartTime, .sessionTime, .laps, .bestLap, .bestLapAt)
-                            End With
-                        End If
-                        lLapData.lastPassTime = 0
-                    End If
-                End If
+            If lLapData Is Nothing Then
+                lLapData = New LapData
+                lLapData.TPNum = pTPnum
+                lLapData.eventID = pEventID
+                lLapData.classID = pClassID
+                lLapData.roundCd = pRoundCD
+                lLapData.roundNum = pRoundNum
+                lLapData.heatName = pHeatName
+                LapDatas.Add(lLapData)
             End If
 
-            '(データベースに無いラップの場合、セッションスタート）
-            If lLapData.lastPassTime = 0 Then
-                ' New session. The 999999 values mark "no lap yet", so the first real lap always
-                ' replaces them.
-                lLapData.lapTime = 0
-                ' Stagger start times each driver from their own first passing. Flag start times
-                ' everyone from the common start time.
-                If _startMode = StartModeType.smStagger Then
-                    lLapData.sessionStartTime = pPassTime
-                    lLapData.sessionStartTimeStr = pPassRecTime
-                Else
-                    lLapData.sessionStartTime = startTimeInSecond
-                    lLapData.sessionStartTimeStr = startTimeStr
-                End If
-                lLapData.laps = 0
-                lLapData.sessionID = mDB.GetSeq("session_id")
-                lLapData.bestLap = 999999
-                lLapData.bestLapAt = 0
-                lLapData.contBestLap = 999999
-                lLapData.contBestLapAt = 0
-                lLapData.contBestLap1 = 999999
-                lLapData.contBestLap2 = 999999
-                lLapData.contBestLap3 = 999999
-                lLapData.cont2BestLap = 999999
-                lLapData.cont2BestLapAt = 0
-                lLapData.cont2BestLap1 = 999999
-                lLapData.cont2BestLap2 = 999999
-                lLapData.errorCnt = 0
-                lLapData.goalFlg = 0
+            ' In Endurance and LAP modes, passings of a finished transponder (goalFlg 1) are ignored.
+            ' Practice never stops accepting them.
+            If _raceMode = RaceModeType.Practice Or lLapData.goalFlg = 0 Then
+
+                'Start timer
                 lLapData.runFlg = 1
-                If _startMode = StartModeType.smFlag Then
-                    If My.Settings.ignoreFirstLapWhenFlagStart Then
-                        ' Ignoring the first lap: this crossing only records the start-to-line
-                        ' time in lap0Time and begins the session with 0 laps.
-                        lLapData.lap0Time = pPassTime - startTimeInSecond
-                    Else
-                        mDB.WriteSessionH(lLapData)
-                        ' Otherwise a synthetic passing is stored at the flag time with 999 hits
-                        ' and strength 99. This crossing then counts as lap 1, measured from the
-                        ' flag.
-                        mDB.WriteSessionD(pTPnum, lLapData.sessionID, startTimeStr, startTimeInSecond, 999, 99, 0, 0, 0, False)
-                        lLapData.lastPassTime = startTimeInSecond
-                        lLapData.sessionTime = 0
-                        lLapData.lapTime = pPassTime - lLapData.lastPassTime
-                        lLapData.lastLapTime = lLapData.lapTime
-                        lLapData.firstLapTime = lLapData.lapTime
-                        lLapData.laps = lLapData.laps + 1
-                        If lLapData.laps > _nowLaps Then
-                            _nowLaps = lLapData.laps
+
+                ' In practice, a gap longer than lapMax seconds closes the old session. Clearing
+                ' lastPassTime then makes this same passing open a new session below.
+                If _raceMode = RaceModeType.Practice Then
+                    'delete over timeout laps
+                    If (pPassTime - lLapData.lastPassTime) > My.Settings.lapMax * 1000 Then
+                        ' A lastPassTime of 0 marks a session that is closed or not yet started, so
+                        ' there is nothing to close.
+                        If lLapData.lastPassTime <> 0 Then
+                            lLapData.runFlg = 0  ' Stop timer
+                            mDB.UpdateSessionH(lLapData)
+                            ' （2）メールを送る（再送信を使用するため、E_Mail_Send_Queue にセットする。）
+                            If My.Settings.lapMail Then
+                                mMailSender.SetMailQ(lLapData.sessionID)
+                            End If
+                            ' （3）ラップデーモンへデータを渡す
+                            If My.Settings.enableLapD = True Then
+                                With lLapData
+                                    mLapD.PutLapDataH(.sessionID, .TPNum, .sessionStartTime, .sessionTime, .laps, .bestLap, .bestLapAt)
+                                End With
+                            End If
+                            lLapData.lastPassTime = 0
                         End If
                     End If
                 End If
 
-                '(既存ラップの場合）
-            Else
-                'Set firstLapTime
-                If lLapData.laps = 1 Then
-                    ' Must run before lapTime is overwritten below, while lapTime still holds lap
-                    ' 1's time.
-                    lLapData.firstLapTime = lLapData.lapTime
-                End If
-
-                'Not lapTime set in write session-D becase of customer request
-                lLapData.lapTime = pPassTime - lLapData.lastPassTime
-                ' Passing times wrap at midnight. Example: last 86399000, now 1000 gives -86398000
-                ' + 86400000 = 2000 ms.
-                If lLapData.lapTime < 0 Then lLapData.lapTime = lLapData.lapTime + 86400000 'midnight
-                'Laps time set in flag start mode
-                If _startMode = StartModeType.smFlag And _raceType = CRaceClass.RaceType.LapAndTime And lLapData.laps = 0 Then
-                    ' With the first crossing ignored, lap 1 in LapAndTime races also includes the
-                    ' time from the flag to that crossing.
-                    lLapData.lapTime = lLapData.lapTime + lLapData.lap0Time
-                End If
-
-                lLapData.laps = lLapData.laps + 1
-                If lLapData.laps > _nowLaps Then
-                    _nowLaps = lLapData.laps
-                End If
-            End If
-            lLapData.lastLapTime = lLapData.lapTime
-
-            'Lap Check
-            If _startMode = StartModeType.smFlag And Not My.Settings.ignoreFirstLapWhenFlagStart Then
-                ' When lap 1 is timed from the flag, it is exempt from the lapMin check.
-                If lLapData.laps > 1 And lLapData.lapTime < My.Settings.lapMin * 1000 Then
-                    lErrFlg = True
-                    lLapData.errorCnt = lLapData.errorCnt + 1
-                End If
-            Else
-                If lLapData.laps > 0 And lLapData.lapTime < My.Settings.lapMin * 1000 Then
-                    lErrFlg = True
-                    lLapData.errorCnt = lLapData.errorCnt + 1
-                End If
-            End If
-
-            'BestLap set
-            If Not (_startMode = StartModeType.smFlag And My.Settings.ignoreFirstLapWhenFlagStart = False And lLapData.laps = 1) Then
-                ' lapTime 0 is the session-start passing, and error laps never become best laps.
-                If lLapData.lapTime <> 0 And lLapData.bestLap > lLapData.lapTime And lErrFlg = False Then
-                    lLapData.bestLap = lLapData.lapTime
-                    lLapData.bestLapAt = lLapData.laps
-                End If
-            End If
-
-            'Set ContistencyBestLap 
-            If _startMode = StartModeType.smFlag And My.Settings.ignoreFirstLapWhenFlagStart = False Then
-                ' Rolling average of the last three laps. An error lap enters the window with
-                ' 999999 added, so no window containing it can set a new best. contBestLapAt is
-                ' the first lap of the window: laps 5, 6 and 7 of 30100, 30400 and 30000 give
-                ' 30167 at lap 5.
-                If lLapData.laps > 1 Then
-                    lLapData.contBestLap3 = lLapData.contBestLap2
-                    lLapData.contBestLap2 = lLapData.contBestLap1
-                    If lErrFlg = False Then
-                        lLapData.contBestLap1 = lLapData.lapTime
+                '(データベースに無いラップの場合、セッションスタート）
+                If lLapData.lastPassTime = 0 Then
+                    ' New session. The 999999 values mark "no lap yet", so the first real lap always
+                    ' replaces them.
+                    lLapData.lapTime = 0
+                    ' Stagger start times each driver from their own first passing. Flag start times
+                    ' everyone from the common start time.
+                    If _startMode = StartModeType.smStagger Then
+                        lLapData.sessionStartTime = pPassTime
+                        lLapData.sessionStartTimeStr = pPassRecTime
                     Else
-                        lLapData.contBestLap1 = lLapData.lapTime + 999999
+                        lLapData.sessionStartTime = startTimeInSecond
+                        lLapData.sessionStartTimeStr = startTimeStr
                     End If
-                    If lLapData.contBestLap > (lLapData.contBestLap1 + lLapData.contBestLap2 + lLapData.contBestLap3) / 3 Then
-                        lLapData.contBestLap = CInt((lLapData.contBestLap1 + lLapData.contBestLap2 + lLapData.contBestLap3) / 3)
-                        lLapData.contBestLapAt = lLapData.laps - 2
-                    End If
-                End If
-            Else
-                If lLapData.laps > 0 Then
-                    lLapData.contBestLap3 = lLapData.contBestLap2
-                    lLapData.contBestLap2 = lLapData.contBestLap1
-                    If lErrFlg = False Then
-                        lLapData.contBestLap1 = lLapData.lapTime
-                    Else
-                        lLapData.contBestLap1 = lLapData.lapTime + 999999
-                    End If
-                    If lLapData.contBestLap > (lLapData.contBestLap1 + lLapData.contBestLap2 + lLapData.contBestLap3) / 3 Then
-                        lLapData.contBestLap = CInt((lLapData.contBestLap1 + lLapData.contBestLap2 + lLapData.contBestLap3) / 3)
-                        lLapData.contBestLapAt = lLapData.laps - 2
-                    End If
-                End If
-            End If
-
-            'Set Cont2istencyBestLap 
-            If _startMode = StartModeType.smFlag And My.Settings.ignoreFirstLapWhenFlagStart = False Then
-                If lLapData.laps > 1 Then
-                    lLapData.cont2BestLap2 = lLapData.cont2BestLap1
-                    If lErrFlg = False Then
-                        lLapData.cont2BestLap1 = lLapData.lapTime
-                    Else
-                        lLapData.cont2BestLap1 = lLapData.lapTime + 999999
-                    End If
-                    If lLapData.cont2BestLap > (lLapData.cont2BestLap1 + lLapData.cont2BestLap2) / 2 Then
-                        lLapData.cont2BestLap = CInt((lLapData.cont2BestLap1 + lLapData.cont2BestLap2) / 2)
-                        ' Two-lap window, so its first lap is laps - 1.
-                        lLapData.cont2BestLapAt = lLapData.laps - 1
-                    End If
-                End If
-            Else
-                If lLapData.laps > 0 Then
-                    lLapData.cont2BestLap2 = lLapData.cont2BestLap1
-                    If lErrFlg = False Then
-                        lLapData.cont2BestLap1 = lLapData.lapTime
-                    Else
-                        lLapData.cont2BestLap1 = lLapData.lapTime + 999999
-                    End If
-                    If lLapData.cont2BestLap > (lLapData.cont2BestLap1 + lLapData.cont2BestLap2) / 2 Then
-                        lLapData.cont2BestLap = CInt((lLapData.cont2BestLap1 + lLapData.cont2BestLap2) / 2)
-                        lLapData.cont2BestLapAt = lLapData.laps - 1
-                    End If
-                End If
-            End If
-
-            'Set Session Time
-            lLapData.lastPassTime = pPassTime
-            ' Session time is measured from sessionStartTime, which is the flag time in flag
-            ' start. It uses the same midnight wrap as lap times.
-            lLapData.sessionTime = pPassTime - lLapData.sessionStartTime
-            If lLapData.sessionTime < 0 Then lLapData.sessionTime = lLapData.sessionTime + 86400000    'midnight
-            ' Error laps are left out of the divisor. Example: 310000 ms over 11 laps with 1 error
-            ' gives 31000. With no valid laps, 999999 is stored.
-            If lLapData.laps > 0 And (lLapData.laps - lLapData.errorCnt) <> 0 Then
-                lLapData.AveLap = CInt(lLapData.sessionTime / (lLapData.laps - lLapData.errorCnt))
-            Else
-                lLapData.AveLap = 999999
-            End If
-
-            ' Save pass data to dataBase.
-            mDB.WriteSessionD(pTPnum, lLapData.sessionID, pPassRecTime, pPassTime, pNumOfHit, pSigStrength, lLapData.lapTime, lLapData.laps, lLapData.sessionTime, lErrFlg)
-
-            'Check goal and set status
-            Select Case _raceMode
-                Case RaceModeType.Endurance
-                    ' _raceTime is in minutes, so 5 finishes at 300000 ms. The finishing passing
-                    ' must not be an error lap.
-                    If lLapData.sessionTime >= _raceTime * 1000 * 60 And lErrFlg = False Then
-                        lLapData.goalFlg = 1
-                    End If
-                Case RaceModeType.LAP
-                    Select Case _startMode
-                        Case StartModeType.smStagger
-                            If lLapData.laps >= _raceLaps Then
-                                lLapData.goalFlg = 1
+                    lLapData.laps = 0
+                    lLapData.sessionID = mDB.GetSeq("session_id")
+                    lLapData.bestLap = 999999
+                    lLapData.bestLapAt = 0
+                    lLapData.contBestLap = 999999
+                    lLapData.contBestLapAt = 0
+                    lLapData.contBestLap1 = 999999
+                    lLapData.contBestLap2 = 999999
+                    lLapData.contBestLap3 = 999999
+                    lLapData.cont2BestLap = 999999
+                    lLapData.cont2BestLapAt = 0
+                    lLapData.cont2BestLap1 = 999999
+                    lLapData.cont2BestLap2 = 999999
+                    lLapData.errorCnt = 0
+                    lLapData.goalFlg = 0
+                    lLapData.runFlg = 1
+                    If _startMode = StartModeType.smFlag Then
+                        If My.Settings.ignoreFirstLapWhenFlagStart Then
+                            ' Ignoring the first lap: this crossing only records the start-to-line
+                            ' time in lap0Time and begins the session with 0 laps.
+                            lLapData.lap0Time = pPassTime - startTimeInSecond
+                        Else
+                            mDB.WriteSessionH(lLapData)
+                            ' Otherwise a synthetic passing is stored at the flag time with 999 hits
+                            ' and strength 99. This crossing then counts as lap 1, measured from the
+                            ' flag.
+                            mDB.WriteSessionD(pTPnum, lLapData.sessionID, startTimeStr, startTimeInSecond, 999, 99, 0, 0, 0, False)
+                            lLapData.lastPassTime = startTimeInSecond
+                            lLapData.sessionTime = 0
+                            lLapData.lapTime = pPassTime - lLapData.lastPassTime
+                            lLapData.lastLapTime = lLapData.lapTime
+                            lLapData.firstLapTime = lLapData.lapTime
+                            lLapData.laps = lLapData.laps + 1
+                            If lLapData.laps > _nowLaps Then
+                                _nowLaps = lLapData.laps
                             End If
-                        Case StartModeType.smFlag
-                            ' In a flag-start lap race, the first transponder to reach _raceLaps
-                            ' finishes the whole race. Every other transponder is then marked
-                            ' finished on its next passing.
-                            If lLapData.laps >= _raceLaps Then
-                                _raceStatus = CDecoder_Base.RaceStatusType.rsFinish
-                            End If
-                            If _raceStatus = RaceStatusType.rsFinish Then
-                                lLapData.goalFlg = 1
-                            End If
-                    End Select
-            End Select
+                        End If
+                    End If
 
-            ' Save to database
-            If lLapData.laps = 0 Then
-                ' A session is inserted on its starting passing (0 laps) and updated afterwards.
-                ' The flag path that counts lap 1 has already inserted its header above.
-                mDB.WriteSessionH(lLapData)
-            Else
-                If lLapData.goalFlg = 1 Then lLapData.runFlg = 0  'Stop timer
-                mDB.UpdateSessionH(lLapData)
+                    '(既存ラップの場合）
+                Else
+                    'Set firstLapTime
+                    If lLapData.laps = 1 Then
+                        ' Must run before lapTime is overwritten below, while lapTime still holds lap
+                        ' 1's time.
+                        lLapData.firstLapTime = lLapData.lapTime
+                    End If
+
+                    'Not lapTime set in write session-D becase of customer request
+                    lLapData.lapTime = pPassTime - lLapData.lastPassTime
+                    ' Passing times wrap at midnight. Example: last 86399000, now 1000 gives -86398000
+                    ' + 86400000 = 2000 ms.
+                    If lLapData.lapTime < 0 Then lLapData.lapTime = lLapData.lapTime + 86400000 'midnight
+                    'Laps time set in flag start mode
+                    If _startMode = StartModeType.smFlag And _raceType = CRaceClass.RaceType.LapAndTime And lLapData.laps = 0 Then
+                        ' With the first crossing ignored, lap 1 in LapAndTime races also includes the
+                        ' time from the flag to that crossing.
+                        lLapData.lapTime = lLapData.lapTime + lLapData.lap0Time
+                    End If
+
+                    lLapData.laps = lLapData.laps + 1
+                    If lLapData.laps > _nowLaps Then
+                        _nowLaps = lLapData.laps
+                    End If
+                End If
+                lLapData.lastLapTime = lLapData.lapTime
+
+                'Lap Check
+                If _startMode = StartModeType.smFlag And Not My.Settings.ignoreFirstLapWhenFlagStart Then
+                    ' When lap 1 is timed from the flag, it is exempt from the lapMin check.
+                    If lLapData.laps > 1 And lLapData.lapTime < My.Settings.lapMin * 1000 Then
+                        lErrFlg = True
+                        lLapData.errorCnt = lLapData.errorCnt + 1
+                    End If
+                Else
+                    If lLapData.laps > 0 And lLapData.lapTime < My.Settings.lapMin * 1000 Then
+                        lErrFlg = True
+                        lLapData.errorCnt = lLapData.errorCnt + 1
+                    End If
+                End If
+
+                'BestLap set
+                If Not (_startMode = StartModeType.smFlag And My.Settings.ignoreFirstLapWhenFlagStart = False And lLapData.laps = 1) Then
+                    ' lapTime 0 is the session-start passing, and error laps never become best laps.
+                    If lLapData.lapTime <> 0 And lLapData.bestLap > lLapData.lapTime And lErrFlg = False Then
+                        lLapData.bestLap = lLapData.lapTime
+                        lLapData.bestLapAt = lLapData.laps
+                    End If
+                End If
+
+                'Set ContistencyBestLap 
+                If _startMode = StartModeType.smFlag And My.Settings.ignoreFirstLapWhenFlagStart = False Then
+                    ' Rolling average of the last three laps. An error lap enters the window with
+                    ' 999999 added, so no window containing it can set a new best. contBestLapAt is
+                    ' the first lap of the window: laps 5, 6 and 7 of 30100, 30400 and 30000 give
+                    ' 30167 at lap 5.
+                    If lLapData.laps > 1 Then
+                        lLapData.contBestLap3 = lLapData.contBestLap2
+                        lLapData.contBestLap2 = lLapData.contBestLap1
+                        If lErrFlg = False Then
+                            lLapData.contBestLap1 = lLapData.lapTime
+                        Else
+                            lLapData.contBestLap1 = lLapData.lapTime + 999999
+                        End If
+                        If lLapData.contBestLap > (lLapData.contBestLap1 + lLapData.contBestLap2 + lLapData.contBestLap3) / 3 Then
+                            lLapData.contBestLap = CInt((lLapData.contBestLap1 + lLapData.contBestLap2 + lLapData.contBestLap3) / 3)
+                            lLapData.contBestLapAt = lLapData.laps - 2
+                        End If
+                    End If
+                Else
+                    If lLapData.laps > 0 Then
+                        lLapData.contBestLap3 = lLapData.contBestLap2
+                        lLapData.contBestLap2 = lLapData.contBestLap1
+                        If lErrFlg = False Then
+                            lLapData.contBestLap1 = lLapData.lapTime
+                        Else
+                            lLapData.contBestLap1 = lLapData.lapTime + 999999
+                        End If
+                        If lLapData.contBestLap > (lLapData.contBestLap1 + lLapData.contBestLap2 + lLapData.contBestLap3) / 3 Then
+                            lLapData.contBestLap = CInt((lLapData.contBestLap1 + lLapData.contBestLap2 + lLapData.contBestLap3) / 3)
+                            lLapData.contBestLapAt = lLapData.laps - 2
+                        End If
+                    End If
+                End If
+
+                'Set Cont2istencyBestLap 
+                If _startMode = StartModeType.smFlag And My.Settings.ignoreFirstLapWhenFlagStart = False Then
+                    If lLapData.laps > 1 Then
+                        lLapData.cont2BestLap2 = lLapData.cont2BestLap1
+                        If lErrFlg = False Then
+                            lLapData.cont2BestLap1 = lLapData.lapTime
+                        Else
+                            lLapData.cont2BestLap1 = lLapData.lapTime + 999999
+                        End If
+                        If lLapData.cont2BestLap > (lLapData.cont2BestLap1 + lLapData.cont2BestLap2) / 2 Then
+                            lLapData.cont2BestLap = CInt((lLapData.cont2BestLap1 + lLapData.cont2BestLap2) / 2)
+                            ' Two-lap window, so its first lap is laps - 1.
+                            lLapData.cont2BestLapAt = lLapData.laps - 1
+                        End If
+                    End If
+                Else
+                    If lLapData.laps > 0 Then
+                        lLapData.cont2BestLap2 = lLapData.cont2BestLap1
+                        If lErrFlg = False Then
+                            lLapData.cont2BestLap1 = lLapData.lapTime
+                        Else
+                            lLapData.cont2BestLap1 = lLapData.lapTime + 999999
+                        End If
+                        If lLapData.cont2BestLap > (lLapData.cont2BestLap1 + lLapData.cont2BestLap2) / 2 Then
+                            lLapData.cont2BestLap = CInt((lLapData.cont2BestLap1 + lLapData.cont2BestLap2) / 2)
+                            lLapData.cont2BestLapAt = lLapData.laps - 1
+                        End If
+                    End If
+                End If
+
+                'Set Session Time
+                lLapData.lastPassTime = pPassTime
+                ' Session time is measured from sessionStartTime, which is the flag time in flag
+                ' start. It uses the same midnight wrap as lap times.
+                lLapData.sessionTime = pPassTime - lLapData.sessionStartTime
+                If lLapData.sessionTime < 0 Then lLapData.sessionTime = lLapData.sessionTime + 86400000    'midnight
+                ' Error laps are left out of the divisor. Example: 310000 ms over 11 laps with 1 error
+                ' gives 31000. With no valid laps, 999999 is stored.
+                If lLapData.laps > 0 And (lLapData.laps - lLapData.errorCnt) <> 0 Then
+                    lLapData.AveLap = CInt(lLapData.sessionTime / (lLapData.laps - lLapData.errorCnt))
+                Else
+                    lLapData.AveLap = 999999
+                End If
+
+                ' Save pass data to dataBase.
+                mDB.WriteSessionD(pTPnum, lLapData.sessionID, pPassRecTime, pPassTime, pNumOfHit, pSigStrength, lLapData.lapTime, lLapData.laps, lLapData.sessionTime, lErrFlg)
+
+                'Check goal and set status
+                Select Case _raceMode
+                    Case RaceModeType.Endurance
+                        ' _raceTime is in minutes, so 5 finishes at 300000 ms. The finishing passing
+                        ' must not be an error lap.
+                        If lLapData.sessionTime >= _raceTime * 1000 * 60 And lErrFlg = False Then
+                            lLapData.goalFlg = 1
+                        End If
+                    Case RaceModeType.LAP
+                        Select Case _startMode
+                            Case StartModeType.smStagger
+                                If lLapData.laps >= _raceLaps Then
+                                    lLapData.goalFlg = 1
+                                End If
+                            Case StartModeType.smFlag
+                                ' In a flag-start lap race, the first transponder to reach _raceLaps
+                                ' finishes the whole race. Every other transponder is then marked
+                                ' finished on its next passing.
+                                If lLapData.laps >= _raceLaps Then
+                                    _raceStatus = CDecoder_Base.RaceStatusType.rsFinish
+                                End If
+                                If _raceStatus = RaceStatusType.rsFinish Then
+                                    lLapData.goalFlg = 1
+                                End If
+                        End Select
+                End Select
+
+                ' Save to database
+                If lLapData.laps = 0 Then
+                    ' A session is inserted on its starting passing (0 laps) and updated afterwards.
+                    ' The flag path that counts lap 1 has already inserted its header above.
+                    mDB.WriteSessionH(lLapData)
+                Else
+                    If lLapData.goalFlg = 1 Then lLapData.runFlg = 0  'Stop timer
+                    mDB.UpdateSessionH(lLapData)
+                End If
+
+                ' 音声とマーキー
+                PlaySoundAndMarquee(lLapData, lErrFlg)
+
+                ' ラップデーモンへデータを渡す
+                If My.Settings.enableLapD = True Then
+                    With lLapData
+                        mLapD.PutLapDataD(.sessionID, .TPNum, .lastPassTime, .sessionTime, .laps, .lapTime, lErrFlg)
+                    End With
+                End If
             End If
-
-            ' 音声とマーキー
-            PlaySoundAndMarquee(lLapData, lErrFlg)
-
-            ' ラップデーモンへデータを渡す
-            If My.Settings.enableLapD = True Then
-                With lLapData
-                    mLapD.PutLapDataD(.sessionID, .TPNum, .lastPassTime, .sessionTime, .laps, .lapTime, lErrFlg)
-                End With
-            End If
-        End If
+        Catch ex As Exception
+            ' A failed passing leaves none of its writes behind, nor the transaction open.
+            mDB.TrRollback()
+            Throw
+        End Try
         ' Commits even when the passing was ignored, ending the transaction opened for every
         ' passing.
         mDB.TrCommit()

@@ -110,12 +110,19 @@ Public Class CRaceClass
     End Sub
 
     ''' <summary>
-    ''' Exceptions are discarded here as well, so a failed COMMIT does not reach the caller.
+    ''' A failed COMMIT reaches the caller.
     ''' </summary>
     Private Sub TrCommit(ByVal pConnection As SQLiteConnection)
+        Dim rCmd As SQLiteCommand = pConnection.CreateCommand
+        rCmd.CommandText = "COMMIT"
+        rCmd.ExecuteNonQuery()
+        rCmd.Dispose()
+    End Sub
+
+    Private Sub TrRollback(ByVal pConnection As SQLiteConnection)
         Try
             Dim rCmd As SQLiteCommand = pConnection.CreateCommand
-            rCmd.CommandText = "COMMIT"
+            rCmd.CommandText = "ROLLBACK"
             rCmd.ExecuteNonQuery()
             rCmd.Dispose()
         Catch ex As Exception
@@ -127,6 +134,8 @@ Public Class CRaceClass
     ''' is generated here.
     ''' </summary>
     Public Sub Write(ByVal pConnection As SQLiteConnection)
+        ' A transaction the caller already holds is joined, and left to the caller to end.
+        Dim lOwnTransaction As Boolean = pConnection.AutoCommit
         TrStart(pConnection)
 
         Dim iCmd As SQLiteCommand = pConnection.CreateCommand
@@ -153,10 +162,15 @@ Public Class CRaceClass
                                 & (FinalHeatMaxSize).ToString & ", " & (FinalHeatMaxSizeA).ToString & ", " & FinalHeatCount.ToString & ", " _
                                  & (CInt(FinalGridOrder)).ToString & ", " & FinalPointNumber.ToString & ")"
         iCmd.Parameters.AddWithValue("@ClassName", ClassName)
-        iCmd.ExecuteNonQuery()
-        iCmd.Dispose()
-
-        TrCommit(pConnection)
+        Try
+            iCmd.ExecuteNonQuery()
+            If lOwnTransaction Then TrCommit(pConnection)
+        Catch ex As Exception
+            If lOwnTransaction Then TrRollback(pConnection)
+            Throw
+        Finally
+            iCmd.Dispose()
+        End Try
 
     End Sub
 

@@ -261,12 +261,12 @@ Public Class CRaceDriver
     ''' </summary>
     Public Sub DriverListImport(ByVal pConnection As System.Data.SQLite.SQLiteConnection, ByVal pEventId As Integer, ByVal pClassID As Integer, ByVal pFileName As String)
         If pFileName = "" Then Exit Sub
-        TrStart(pConnection)
-        ' The delete is committed before the file is opened. A file that fails to open or read
-        ' still leaves the class with no entries, because the outer catch discards the error.
-        DriverAllDelete(pConnection, pEventId, pClassID)
-        TrCommit(pConnection)
         Using iTextFieldParser As New Microsoft.VisualBasic.FileIO.TextFieldParser(pFileName, System.Text.Encoding.GetEncoding("UTF-8"))
+            ' The delete is committed once the file is open, so a file that cannot be opened
+            ' leaves the class's entries as they were.
+            TrStart(pConnection)
+            DriverAllDelete(pConnection, pEventId, pClassID)
+            TrCommit(pConnection)
             'フィールドが引用符で区切られているか
             Try
                 'フィールドが引用符で区切られているか。
@@ -282,8 +282,9 @@ Public Class CRaceDriver
                 EventID = pEventId
                 ClassID = pClassID
                 While iTextFieldParser.EndOfData = False
-                    Dim row As String() = iTextFieldParser.ReadFields()
+                    Dim row As String()
                     Try
+                        row = iTextFieldParser.ReadFields()
                         ' Rows with fewer than two fields are skipped. A row whose first field is
                         ' empty gets a generated E-number in Write.
                         If row.Length >= 2 Then
@@ -298,8 +299,8 @@ Public Class CRaceDriver
                             Write(pConnection)
                         End If
                     Catch ex As Exception
-                        ' A failing row shows its message and the import continues. Each row is
-                        ' committed on its own, so rows before the failure stay.
+                        ' A failing or unreadable row shows its message and the import continues.
+                        ' Each row is committed on its own, so rows before the failure stay.
                         MsgBox(ex.Message)
                     End Try
 

@@ -353,14 +353,15 @@ Public Class CResult
 
         Dim dt As New DataTable
         For roundnum As Integer = 1 To pRoundCount
-            ' Sorted by cont2_best_lap ascending, so the quickest lap scores most.
+            ' Sorted by cont2_best_lap ascending, so the quickest lap scores most. A session with
+            ' none counts as 999999, the value for no lap, and comes last.
             sql = _
                 "select * from session_h where " & _
                 " delete_flg = 0 and event_id = " & pEventId.ToString & _
                 " and class_id = " & pClassId.ToString & _
                 " and round_cd = " & pSrcRoundId.ToString & _
                 " and round_num = " & roundnum.ToString & _
-                " order by cont2_best_lap"
+                " order by ifnull(cont2_best_lap, 999999)"
 
             adp = New SQLiteDataAdapter(sql, _connection)
             dt.Rows.Clear()
@@ -377,7 +378,7 @@ Public Class CResult
                     With dt.Rows(i)
                         ' Laps is fixed at 1, so the tie check below compares lap times only.
                         Dim lapsGCup As Integer = 1
-                        Dim raceTimeGCup As Integer = .Item("cont2_best_lap")
+                        Dim raceTimeGCup As Integer = If(IsDBNull(.Item("cont2_best_lap")), 999999, .Item("cont2_best_lap"))
                         With rPoint(n)
                             .Laps(roundnum) = lapsGCup
                             .RaceTime(roundnum) = raceTimeGCup

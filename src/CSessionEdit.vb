@@ -77,6 +77,8 @@ Public Class CSessionEdit
             _lapTime = 0
             _errFlg = 0
         End If
+        DataReader.Close()
+        Command.Dispose()
 
     End Sub
 
@@ -128,7 +130,8 @@ Public Class CSessionEdit
 
         Command.Dispose()
 
-        If DataReader.HasRows Then
+        ' With no valid row the aggregate still returns one row, of nulls; nothing is updated then.
+        If DataReader.HasRows AndAlso Not IsDBNull(DataReader("session_time")) Then
             sessionTime = CType(DataReader("session_time"), Integer)
             laps = CType(DataReader("laps"), Integer)
             If IsDBNull(DataReader("best_lap")) Then
@@ -139,6 +142,7 @@ Public Class CSessionEdit
                 aveLap = 999999
             Else
                 bestLap = CType(DataReader("best_lap"), Integer)
+                DataReader.Close()
 
                 Command = Connection.CreateCommand
                 ' If several valid laps share the best time, whichever row the query returns first
@@ -152,6 +156,7 @@ Public Class CSessionEdit
                 ' Session time over laps, truncated: 300500 over 4 laps gives 75125.
                 aveLap = CInt(Fix(sessionTime / laps))
             End If
+            DataReader.Close()
 
             Command = Connection.CreateCommand
 
@@ -164,6 +169,7 @@ Public Class CSessionEdit
             Command.Dispose()
 
         End If
+        DataReader.Close()
     End Sub
 
     ''' <summary>

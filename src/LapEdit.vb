@@ -77,6 +77,8 @@ Public Class LapEdit
             _lapTime = 0
             _errFlg = 0
         End If
+        DataReader.Close()
+        Command.Dispose()
 
     End Sub
 
@@ -128,7 +130,8 @@ Public Class LapEdit
 
         Command.Dispose()
 
-        If DataReader.HasRows Then
+        ' With no valid row the aggregate still returns one row, of nulls; nothing is updated then.
+        If DataReader.HasRows AndAlso Not IsDBNull(DataReader("session_time")) Then
             sessionTime = CType(DataReader("session_time"), Integer)
             laps = CType(DataReader("laps"), Integer)
             If IsDBNull(DataReader("best_lap")) Then
@@ -137,6 +140,7 @@ Public Class LapEdit
                 aveLap = 999999
             Else
                 bestLap = CType(DataReader("best_lap"), Integer)
+                DataReader.Close()
 
                 Command = _connection.CreateCommand
                 Command.CommandText = "select lap from session_d where error_flg=0 and session_id = " & _sessionID.ToString & " and lap_time = " & bestLap.ToString
@@ -148,6 +152,7 @@ Public Class LapEdit
                 ' Truncates toward zero: 181000 over 3 laps gives 60333.
                 aveLap = CInt(Fix(sessionTime / laps))
             End If
+            DataReader.Close()
 
             Command = _connection.CreateCommand
 
@@ -161,6 +166,7 @@ Public Class LapEdit
             Command.Dispose()
 
         End If
+        DataReader.Close()
     End Sub
 
     ''' <summary>

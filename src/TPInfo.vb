@@ -152,6 +152,8 @@ Public Class TPInfo
             noRecord = True
 
         End If
+        DataReader.Close()
+        Command.Dispose()
 
     End Sub
 

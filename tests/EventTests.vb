@@ -92,6 +92,23 @@ Public Class EventTests
     End Sub
 
     <Fact>
+    Public Sub ClassWriteLeavesTheCallersTransactionAndRollsBackAFailedInsert()
+        OnUi(Sub()
+            Dim lEvent As CEvent = NewRaceEvent("Class Write Cup", 10)
+            Using lBegin As New System.Data.SQLite.SQLiteCommand("begin", FormMain.con)
+                lBegin.ExecuteNonQuery()
+            End Using
+            Call New CRaceClass With {.EventId = lEvent.EventID, .ID = 2, .ClassName = "Senior"}.Write(FormMain.con)
+            Using lRollback As New System.Data.SQLite.SQLiteCommand("rollback", FormMain.con)
+                lRollback.ExecuteNonQuery()
+            End Using
+            Assert.Equal(0, Query("select * from m_class where event_id = @p0 and id = 2", lEvent.EventID).Rows.Count)
+            Assert.ThrowsAny(Of Exception)(Sub() Call New CRaceClass With {.EventId = lEvent.EventID, .ID = 1, .ClassName = "Junior"}.Write(FormMain.con))
+            Assert.True(FormMain.con.AutoCommit)
+        End Sub)
+    End Sub
+
+    <Fact>
     Public Sub ImportSkipsShortRowsAndNumbersBlankTransponders()
         OnUi(Sub()
             Dim lEvent As CEvent = NewRaceEvent("Import Cup", 10)
@@ -103,6 +120,9 @@ Public Class EventTests
             Assert.Equal("タカハシ", lRows.Rows(2)("driver_memo"))
             Assert.Equal("Tanaka Shiro", lRows.Rows(3)("driver_name"))
             Assert.Equal("Team Blue", lRows.Rows(3)("driver_team"))
+            ' A file that cannot be opened leaves the class's entries as they were.
+            Assert.ThrowsAny(Of Exception)(Sub() Call New CRaceDriver().DriverListImport(FormMain.con, lEvent.EventID, 1, IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid.ToString("N") & ".txt")))
+            Assert.Equal(4, Query("select * from m_entry where event_id = @p0", lEvent.EventID).Rows.Count)
         End Sub)
     End Sub
 

@@ -52,6 +52,17 @@ Public Class ResultTests
     End Sub
 
     <Fact>
+    Public Sub RestartDeletesTheHeatHeadersOfItsOwnEventOnly()
+        OnUi(Sub()
+            Dim lKept As CEvent = TimedHeat("Kept Cup")
+            Dim lRestarted As CEvent = TimedHeat("Restart Cup")
+            FormMain.mDecoder.mDB.DeleteHeaderData(lRestarted.RaceIdentify)
+            Assert.Equal(0, Query("select * from session_h where event_id = @p0", lRestarted.EventID).Rows.Count)
+            Assert.Equal(3, Query("select * from session_h where event_id = @p0", lKept.EventID).Rows.Count)
+        End Sub)
+    End Sub
+
+    <Fact>
     Public Sub LapCheckListsSessionsAndLapEditRecountsThem()
         OnUi(Sub()
             Dim lEvent As CEvent = TimedHeat("Lap Check Cup")
@@ -68,6 +79,10 @@ Public Class ResultTests
             Assert.Equal(2, CInt(lHead("laps")))
             Assert.Equal(11000, CInt(lHead("best_lap")))
             lEdit.UnDeleteLap()
+            Assert.Equal(3, CInt(Query("select laps from session_h where session_id = @p0", lSession).Rows(0)(0)))
+            ' A lap that is not there loads session 0, which has no rows to recount.
+            lEdit.getLapData(lSession, 99)
+            lEdit.DeleteLap()
             Assert.Equal(3, CInt(Query("select laps from session_h where session_id = @p0", lSession).Rows(0)(0)))
         End Sub)
     End Sub

@@ -15,15 +15,23 @@ Public Class TimingTests
         pDecoder.Flush()
     End Sub
 
+    ''' <summary>A pty pair from socat: the program's end is pDir/prog, the decoder's pDir/dec.</summary>
+    Private Shared Function StartPtyPair(ByRef pDir As String) As Process
+        Dim lDir As String = IO.Path.Combine(IO.Path.GetTempPath(), "race-pty-" & Guid.NewGuid.ToString("N"))
+        IO.Directory.CreateDirectory(lDir)
+        pDir = lDir
+        Dim lSocat As Process = Process.Start("socat", "pty,raw,echo=0,link=" & lDir & "/prog pty,raw,echo=0,link=" & lDir & "/dec")
+        Assert.True(WaitFor(Function() IO.File.Exists(lDir & "/prog") And IO.File.Exists(lDir & "/dec")))
+        Return lSocat
+    End Function
+
     <Fact>
     Public Sub RaceTimedFromSerialPassings()
         OnUi(Sub()
             Dim lEvent As CEvent = NewRaceEvent("Timing Cup", 10, "2000001", "2000002")
-            Dim lDir As String = IO.Path.Combine(IO.Path.GetTempPath(), "race-pty-" & Guid.NewGuid.ToString("N"))
-            IO.Directory.CreateDirectory(lDir)
-            Dim lSocat As Process = Process.Start("socat", "pty,raw,echo=0,link=" & lDir & "/prog pty,raw,echo=0,link=" & lDir & "/dec")
+            Dim lDir As String = Nothing
+            Dim lSocat As Process = StartPtyPair(lDir)
             Try
-                Assert.True(WaitFor(Function() IO.File.Exists(lDir & "/prog") And IO.File.Exists(lDir & "/dec")))
                 Dim lDecoder As CDecoderMylaps = FormMain.mDecoder
                 Assert.True(lDecoder.SerialConnect(lDir & "/prog"))
                 Using lEnd As New IO.FileStream(lDir & "/dec", IO.FileMode.Open, IO.FileAccess.ReadWrite, IO.FileShare.ReadWrite, 1)
@@ -74,6 +82,65 @@ Public Class TimingTests
             CallPrivate(Forms.DialogStart, "ProcessPassData")
             Assert.Equal({"", "", "OK"}, lOrder.Rows.Cast(Of DataRow).Select(Function(r) r("Check").ToString))
             FormMain.mDecoder.RaceStop()
+        End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Rc2HandshakeWithoutAnswerRefusesTheConnectionAndClosesThePort()
+        OnUi(Sub()
+            Dim lMain As FormMain = Home.Main
+            Dim lSettings As Global.Race.My.MySettings = Global.Race.My.MySettings.Default
+            Dim lRc2 As Boolean = lSettings.rc2Mode
+            Dim lDir As String = Nothing
+            Dim lSocat As Process = StartPtyPair(lDir)
+            Try
+                lSettings.rc2Mode = True
+                Using lEnd As New IO.FileStream(lDir & "/dec", IO.FileMode.Open, IO.FileAccess.ReadWrite, IO.FileShare.ReadWrite, 1)
+                    ' The decoder answers "?00", then sends an empty line where the next reply belongs.
+                    Dim lReply As Threading.Tasks.Task = Threading.Tasks.Task.Run(Sub()
+                                                                                     Threading.Thread.Sleep(300)
+                                                                                     Dim lBytes() As Byte = Text.Encoding.ASCII.GetBytes(ChrW(1) & "$" & vbTab & "1001" & vbTab & "1" & vbCrLf & vbCrLf)
+                                                                                     lEnd.Write(lBytes, 0, lBytes.Length)
+                                                                                     lEnd.Flush()
+                                                                                 End Sub)
+                    Assert.False(FormMain.mDecoder.SerialConnect(lDir & "/prog"))
+                    lReply.Wait()
+                    lSettings.rc2Mode = lRc2
+                    Assert.True(FormMain.mDecoder.SerialConnect(lDir & "/prog"))
+                End Using
+            Finally
+                lSettings.rc2Mode = lRc2
+                FormMain.mDecoder.SerialClose()
+                lSocat.Kill()
+            End Try
+        End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub LanDecoderSkipsEmptyRecordsAndConnectsAgainAfterItsReceiveEnded()
+        OnUi(Sub()
+            Dim lMain As FormMain = Home.Main
+            Dim lListener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+            lListener.Start()
+            Dim lDecoder As New CDecoderMylapsLAN(CDecoder_Base.AppModeType.amRace) With {.Port = CType(lListener.LocalEndpoint, Net.IPEndPoint).Port}
+            Dim lReceive As Reflection.FieldInfo = GetType(CDecoderMylapsLAN).GetField("receiveThread", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+            Try
+                Assert.True(lDecoder.SerialConnect())
+                Using lClient As Net.Sockets.TcpClient = lListener.AcceptTcpClient()
+                    Dim lBytes() As Byte = Text.Encoding.UTF8.GetBytes(vbLf & vbLf & ChrW(1) & "#" & vbTab & "1001" & vbTab & "1" & vbTab & "7" & vbLf)
+                    lClient.GetStream().Write(lBytes, 0, lBytes.Length)
+                    Assert.True(WaitFor(Function() lDecoder.DecoderConnected))
+                    ' A passing record cut short ends the receive thread.
+                    lBytes = Text.Encoding.UTF8.GetBytes(ChrW(1) & "@" & vbTab & "1001" & vbLf)
+                    lClient.GetStream().Write(lBytes, 0, lBytes.Length)
+                    Assert.True(WaitFor(Function() Not CType(lReceive.GetValue(lDecoder), Threading.Thread).IsAlive))
+                End Using
+                Assert.True(lDecoder.SerialConnect())
+                Assert.True(WaitFor(Function() lListener.Pending()))
+            Finally
+                lDecoder.SerialClose()
+                lListener.Stop()
+            End Try
         End Sub)
     End Sub
 
