@@ -416,8 +416,8 @@ Partial Public Class FormMain
                 strCopy = strCopy & vbCrLf
             End With
         Next
-        ' With no rows the text is empty, and Clipboard.SetText throws for an empty string.
-        Clipboard.SetText(strCopy)
+        ' With no rows the text is empty, which Clipboard.SetText refuses, so nothing is copied.
+        If strCopy <> "" Then Clipboard.SetText(strCopy)
     End Sub
 
     Private Sub ButtonResultTotalCopy_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonResultTotalCopy.Click
@@ -453,7 +453,7 @@ Partial Public Class FormMain
                 strCopy = strCopy & vbCrLf
             End With
         Next
-        Clipboard.SetText(strCopy)
+        If strCopy <> "" Then Clipboard.SetText(strCopy)
     End Sub
 
     Private Sub ButtonResultCopy_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonResultCopy.Click
@@ -486,7 +486,7 @@ Partial Public Class FormMain
                 strCopy = strCopy & vbCrLf
             End With
         Next
-        Clipboard.SetText(strCopy)
+        If strCopy <> "" Then Clipboard.SetText(strCopy)
     End Sub
 #End Region
 

@@ -42,15 +42,14 @@ Partial Public Class FormMain
             Select Case mRoundCD
                 Case 0, 1
                     ' The text must match these labels exactly. Any other text orders by projected
-                    ' laps and time. SQLite sorts NULL before any value in ascending order, so a
-                    ' car with no recorded time sorts above timed cars.
+                    ' laps and time. A car with no recorded time sorts below timed cars.
                     Select Case TextBoxRaceType.Text
                         Case "Best Lap"
-                            mExpr = "h.BestLap"
+                            mExpr = "h.BestLap nulls last"
                         Case "Cont. 3Lap Best"
-                            mExpr = "h.Cont3"
+                            mExpr = "h.Cont3 nulls last"
                         Case "G Lap"
-                            mExpr = "h.glap"
+                            mExpr = "h.glap nulls last"
                         Case Else
                             mExpr = "h.FLaps desc, h.FRunTime"
                     End Select
@@ -112,20 +111,31 @@ Partial Public Class FormMain
                 Else
                     dataTableMain.Rows(i)("Gap") = (dataTableMain.Rows(i - 1)("Laps") - dataTableMain.Rows(i)("Laps")).ToString & " LAP"
                 End If
-                ' CDbl on a DBNull value throws. The Catch at the end logs the error and skips the
-                ' rest of this refresh.
-                mDiff = CDbl(dataTableMain.Rows(i)("Best Lap")) - CDbl(dataTableMain.Rows(0)("Best Lap"))
-                dataTableMain.Rows(i)("DiffB") = mDiff.ToString("0.000")
-                mDiff = CDbl(dataTableMain.Rows(i)("Best Lap")) - CDbl(dataTableMain.Rows(i - 1)("Best Lap"))
-                dataTableMain.Rows(i)("GapB") = mDiff.ToString("0.000")
-                mDiff = CDbl(dataTableMain.Rows(i)("Cont3")) - CDbl(dataTableMain.Rows(0)("Cont3"))
-                dataTableMain.Rows(i)("DiffC") = mDiff.ToString("0.000")
-                mDiff = CDbl(dataTableMain.Rows(i)("Cont3")) - CDbl(dataTableMain.Rows(i - 1)("Cont3"))
-                dataTableMain.Rows(i)("GapC") = mDiff.ToString("0.000")
-                mDiff = CDbl(dataTableMain.Rows(i)("G Lap")) - CDbl(dataTableMain.Rows(0)("G Lap"))
-                dataTableMain.Rows(i)("DiffG") = mDiff.ToString("0.000")
-                mDiff = CDbl(dataTableMain.Rows(i)("G Lap")) - CDbl(dataTableMain.Rows(i - 1)("G Lap"))
-                dataTableMain.Rows(i)("GapG") = mDiff.ToString("0.000")
+                ' An empty time on either side leaves its difference empty.
+                If Not IsDBNull(dataTableMain.Rows(i)("Best Lap")) And Not IsDBNull(dataTableMain.Rows(0)("Best Lap")) Then
+                    mDiff = CDbl(dataTableMain.Rows(i)("Best Lap")) - CDbl(dataTableMain.Rows(0)("Best Lap"))
+                    dataTableMain.Rows(i)("DiffB") = mDiff.ToString("0.000")
+                End If
+                If Not IsDBNull(dataTableMain.Rows(i)("Best Lap")) And Not IsDBNull(dataTableMain.Rows(i - 1)("Best Lap")) Then
+                    mDiff = CDbl(dataTableMain.Rows(i)("Best Lap")) - CDbl(dataTableMain.Rows(i - 1)("Best Lap"))
+                    dataTableMain.Rows(i)("GapB") = mDiff.ToString("0.000")
+                End If
+                If Not IsDBNull(dataTableMain.Rows(i)("Cont3")) And Not IsDBNull(dataTableMain.Rows(0)("Cont3")) Then
+                    mDiff = CDbl(dataTableMain.Rows(i)("Cont3")) - CDbl(dataTableMain.Rows(0)("Cont3"))
+                    dataTableMain.Rows(i)("DiffC") = mDiff.ToString("0.000")
+                End If
+                If Not IsDBNull(dataTableMain.Rows(i)("Cont3")) And Not IsDBNull(dataTableMain.Rows(i - 1)("Cont3")) Then
+                    mDiff = CDbl(dataTableMain.Rows(i)("Cont3")) - CDbl(dataTableMain.Rows(i - 1)("Cont3"))
+                    dataTableMain.Rows(i)("GapC") = mDiff.ToString("0.000")
+                End If
+                If Not IsDBNull(dataTableMain.Rows(i)("G Lap")) And Not IsDBNull(dataTableMain.Rows(0)("G Lap")) Then
+                    mDiff = CDbl(dataTableMain.Rows(i)("G Lap")) - CDbl(dataTableMain.Rows(0)("G Lap"))
+                    dataTableMain.Rows(i)("DiffG") = mDiff.ToString("0.000")
+                End If
+                If Not IsDBNull(dataTableMain.Rows(i)("G Lap")) And Not IsDBNull(dataTableMain.Rows(i - 1)("G Lap")) Then
+                    mDiff = CDbl(dataTableMain.Rows(i)("G Lap")) - CDbl(dataTableMain.Rows(i - 1)("G Lap"))
+                    dataTableMain.Rows(i)("GapG") = mDiff.ToString("0.000")
+                End If
             Next
 
             Dim mGCount As Integer = 0
@@ -626,7 +636,7 @@ Partial Public Class FormMain
             ' 36067.40 colours i light blue and j papaya.
             For i As Integer = 0 To DataGridViewMain.Rows.Count - 1
                 For j As Integer = 0 To i - 1
-                    If (IsDate(dataTableMain.Rows(j)("pass_time")) = False) And (IsDBNull(dataTableMain.Rows(i)("pass_time")) = False) AndAlso (((dataTableMain.Rows(j)("pass_time") - dataTableMain.Rows(i)("pass_time")) < 0.5) And (dataTableMain.Rows(j)("pass_time") > dataTableMain.Rows(i)("pass_time"))) Then
+                    If (IsDBNull(dataTableMain.Rows(j)("pass_time")) = False) And (IsDBNull(dataTableMain.Rows(i)("pass_time")) = False) AndAlso (((dataTableMain.Rows(j)("pass_time") - dataTableMain.Rows(i)("pass_time")) < 0.5) And (dataTableMain.Rows(j)("pass_time") > dataTableMain.Rows(i)("pass_time"))) Then
 
                         DataGridViewMain("Car#", i).Style.BackColor = System.Drawing.Color.LightBlue
                         DataGridViewMain("Car#", j).Style.BackColor = System.Drawing.Color.PapayaWhip

@@ -385,7 +385,8 @@ Partial Public Class FormMain
     '/* ======================================================================= */
     Private Sub DataGridViewMain_SelectionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataGridViewMain.SelectionChanged
         ' Clears the highlight on the current row each time the selection changes, so the main
-        ' grid never shows a selected row.
+        ' grid never shows a selected row. With no current cell there is no row to clear.
+        If DataGridViewMain.CurrentCell Is Nothing Then Return
         DataGridViewMain.Rows(DataGridViewMain.CurrentCell.RowIndex).Selected = False
     End Sub
 

@@ -50,6 +50,8 @@ Partial Public Class FormMain
                 Dim lRoundCd As Integer = Me.DataGridViewLapCheckSession.SelectedRows(0).Cells("round_cd").Value
                 'リザルトを集計
                 SummarizeResult(Me.mEvent.RaceIdentify.EventID, lClassID, lRoundCd)
+                UpdateViewResult()
+                UpdateViewResultTotal()
             End If
         End If
     End Sub

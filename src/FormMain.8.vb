@@ -30,15 +30,17 @@ Partial Public Class FormMain
             content = content & "Laps" & vbTab
             For i As Integer = 0 To dataTableMain.Rows.Count - 1
                 If Not IsDBNull(dataTableMain.Rows(i).Item("Laps")) Then
-                    content = content & dataTableMain.Rows(i).Item("Laps").ToString & vbTab
+                    content = content & dataTableMain.Rows(i).Item("Laps").ToString
                 End If
+                content = content & vbTab
             Next
             content = content & vbCrLf
             content = content & "Race Time" & vbTab
             For i As Integer = 0 To dataTableMain.Rows.Count - 1
                 If Not IsDBNull(dataTableMain.Rows(i).Item("Race Time")) Then
-                    content = content & dataTableMain.Rows(i).Item("Race Time").ToString & vbTab
+                    content = content & dataTableMain.Rows(i).Item("Race Time").ToString
                 End If
+                content = content & vbTab
             Next
             content = content & vbCrLf
             Select Case mEvent.CurrentRaceType
@@ -53,17 +55,18 @@ Partial Public Class FormMain
                 Select Case mEvent.CurrentRaceType
                     Case CRaceClass.RaceType.CBest3Lap
                         If Not IsDBNull(dataTableMain.Rows(i).Item("Cont3")) Then
-                            content = content & CDbl(dataTableMain.Rows(i).Item("Cont3")).ToString("0.000") & vbTab
+                            content = content & CDbl(dataTableMain.Rows(i).Item("Cont3")).ToString("0.000")
                         End If
                     Case CRaceClass.RaceType.GLap
                         If Not IsDBNull(dataTableMain.Rows(i).Item("G Lap")) Then
-                            content = content & CDbl(dataTableMain.Rows(i).Item("G Lap")).ToString("0.000") & vbTab
+                            content = content & CDbl(dataTableMain.Rows(i).Item("G Lap")).ToString("0.000")
                         End If
                     Case Else
                         If Not IsDBNull(dataTableMain.Rows(i).Item("Best Lap")) Then
-                            content = content & CDbl(dataTableMain.Rows(i).Item("Best Lap")).ToString("0.000") & vbTab
+                            content = content & CDbl(dataTableMain.Rows(i).Item("Best Lap")).ToString("0.000")
                         End If
                 End Select
+                content = content & vbTab
             Next
             content = content & vbCrLf
             ' A VB array bound is the upper index, so max(lap) = 12 gives 13 slots (0 to 12); slot
@@ -173,6 +176,7 @@ Partial Public Class FormMain
 
             Dim lTimeSec As Double
             For i As Integer = 0 To dataTableResult.Rows.Count - 1
+                lTimeSec = 0
                 Dim lDriverName As String = dataTableResult.Rows(i).Item("driver_name").ToString
                 If lDriverName = "" Then
                     lDriverName = dataTableResult.Rows(i).Item("tp_no").ToString
@@ -218,23 +222,22 @@ Partial Public Class FormMain
 
                 ' This second Select ends each row with its lap column and line break. GO_Finish
                 ' and GP_L add nothing here or above, so their rows produce no text. A null lap
-                ' cell makes the division throw. The writer opens only after the loop, so the
-                ' previous resultBoard.txt then stays unchanged.
+                ' cell is written empty.
                 Select Case mEvent.CurrentGridOrder
                     Case CRaceClass.GridOrder.FinalLapAndTime
                     Case CRaceClass.GridOrder.FinalPoint
                     Case CRaceClass.GridOrder.PointLapAndTime
-                        txtContents = txtContents & (dataTableResult.Rows(i).Item("best_lap") / 1000).ToString("0.000") & vbTab & vbCrLf
+                        txtContents = txtContents & If(IsDBNull(dataTableResult.Rows(i).Item("best_lap")), "", (dataTableResult.Rows(i).Item("best_lap") / 1000).ToString("0.000")) & vbTab & vbCrLf
                     Case CRaceClass.GridOrder.PointGLap
-                        txtContents = txtContents & (dataTableResult.Rows(i).Item("cont2_best_lap") / 1000).ToString("0.000") & vbTab & vbCrLf
+                        txtContents = txtContents & If(IsDBNull(dataTableResult.Rows(i).Item("cont2_best_lap")), "", (dataTableResult.Rows(i).Item("cont2_best_lap") / 1000).ToString("0.000")) & vbTab & vbCrLf
                     Case CRaceClass.GridOrder.Untouched, CRaceClass.GridOrder.PointBestLap
-                        txtContents = txtContents & (dataTableResult.Rows(i).Item("best_lap") / 1000).ToString("0.000") & vbTab & vbCrLf
+                        txtContents = txtContents & If(IsDBNull(dataTableResult.Rows(i).Item("best_lap")), "", (dataTableResult.Rows(i).Item("best_lap") / 1000).ToString("0.000")) & vbTab & vbCrLf
                     Case CRaceClass.GridOrder.BestLap
-                        txtContents = txtContents & (dataTableResult.Rows(i).Item("best_lap") / 1000).ToString("0.000") & vbTab & vbCrLf
+                        txtContents = txtContents & If(IsDBNull(dataTableResult.Rows(i).Item("best_lap")), "", (dataTableResult.Rows(i).Item("best_lap") / 1000).ToString("0.000")) & vbTab & vbCrLf
                     Case CRaceClass.GridOrder.CBest3Lap
-                        txtContents = txtContents & (dataTableResult.Rows(i).Item("cont_best_lap") / 1000).ToString("0.000") & vbTab & vbCrLf
+                        txtContents = txtContents & If(IsDBNull(dataTableResult.Rows(i).Item("cont_best_lap")), "", (dataTableResult.Rows(i).Item("cont_best_lap") / 1000).ToString("0.000")) & vbTab & vbCrLf
                     Case CRaceClass.GridOrder.LapAndTime
-                        txtContents = txtContents & (dataTableResult.Rows(i).Item("best_lap") / 1000).ToString("0.000") & vbTab & vbCrLf
+                        txtContents = txtContents & If(IsDBNull(dataTableResult.Rows(i).Item("best_lap")), "", (dataTableResult.Rows(i).Item("best_lap") / 1000).ToString("0.000")) & vbTab & vbCrLf
                     Case Else
                 End Select
 
@@ -409,7 +412,7 @@ Partial Public Class FormMain
             If My.Settings.secretMode Then
                 dataHide = " and (m_tp.data_hide = 0 or m_tp.data_hide is null)"
             End If
-            query = "select h.tp_no TPNum, c.class_name Class, e.driver_name Driver from session_h h, m_entry e, m_class c " _
+            query = "select h.tp_no TPNum, c.class_name Class, e.driver_name Driver from session_h h left join m_tp on m_tp.tp_no = h.tp_no, m_entry e, m_class c " _
                 & " where h.tp_no = e.tp_no And h.event_id = e.event_id and e.class_id = c.id and e.event_id = c.event_id " _
                 & " and h.event_id = " & mEvent.EventID.ToString & classCondition & dataHide & " group by h.tp_no order by min(best_lap)"
             Dim adapter As New SQLiteDataAdapter(query, mDecoder.DBConnectionLap)

@@ -87,4 +87,15 @@ Public Class ResultTests
         End Sub)
     End Sub
 
+    <Fact>
+    Public Sub MainWindowCopesWithNoRowsAndNoCurrentCell()
+        OnUi(Sub()
+            Dim lMain As FormMain = Home.Main
+            lMain.mResult.DataTableResultTotalPoint.Rows.Clear()
+            CallPrivate(lMain, "ButtonPonitResultTotalCopy_Click")
+            lMain.DataGridViewMain.CurrentCell = Nothing
+            CallPrivate(lMain, "DataGridViewMain_SelectionChanged")
+        End Sub)
+    End Sub
+
 End Class
