@@ -150,7 +150,8 @@ Public Class DialogEventDriver
         If DialogEventDriverChangeTPN.ShowDialog() = Windows.Forms.DialogResult.OK Then
             ' After OK, tmpDriverInfo.TpNo already holds the new number.
             FormMain.mDecoder.mDB.ChangeTPN(lOldTPNum, tmpDriverInfo.TpNo, tmpDriverInfo.EventID, tmpDriverInfo.ClassID)
-            SetInfoToTextBox()
+            ' Only the number is shown again, so unsaved edits of the other fields stay.
+            TextBoxTpNo.Text = tmpDriverInfo.TpNo
             FormEvent.UpdateDriverList()
         End If
     End Sub

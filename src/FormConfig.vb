@@ -15,10 +15,11 @@ Public Class FormConfig
     ''' <remarks></remarks>
     Public Function GetComportName() As String
         Dim f As String = ""
-        ' Selecting the saved index also changes the combo on the form. With no usable entry the
-        ' name falls back to "com1".
-        If My.Settings.comPortID < ComboBoxComPort.Items.Count Then
-            ComboBoxComPort.SelectedIndex = My.Settings.comPortID
+        ' Selecting the saved port also changes the combo on the form. It is found by name, as
+        ' the list's order changes when ports come and go. With no usable entry the name falls
+        ' back to "com1".
+        If ComboBoxComPort.Items.Contains(My.Settings.comPortName) Then
+            ComboBoxComPort.SelectedItem = My.Settings.comPortName
             f = ComboBoxComPort.Text
         Else
             ComboBoxComPort.SelectedIndex = -1
@@ -57,7 +58,7 @@ Public Class FormConfig
             Exit Sub
         End If
 
-        SaveMysettings()
+        If Not SaveMysettings() Then Exit Sub
         MsgBox(My.Resources.ConfigString2, MsgBoxStyle.Information, "Config")
 
         Me.Close()
@@ -66,12 +67,12 @@ Public Class FormConfig
     ''' save data in settings
     ''' </summary>
     ''' <remarks></remarks>
-    Private Sub SaveMysettings()
+    Private Function SaveMysettings() As Boolean
         Try
             My.Settings.trackName = TextBoxTrackName.Text
             ' CDbl parses with the current culture and CInt rounds half to even, so "12.5" saves
-            ' 12 and "13.5" saves 14. Text that cannot be converted jumps to the Catch and Save is
-            ' never reached.
+            ' 12 and "13.5" saves 14. Text that cannot be converted jumps to the Catch, Save is
+            ' never reached and the form stays open.
             My.Settings.lapMin = CInt(CDbl(TextBoxMinLap.Text))
             My.Settings.lapMax = CInt(CDbl(TextBoxMaxLap.Text))
             My.Settings.timeReadLang = ComboBoxTimeReadLanguage.SelectedIndex
@@ -82,27 +83,31 @@ Public Class FormConfig
                 My.Settings.ignoreFirstLapWhenFlagStart = False
             End If
             My.Settings.comPortID = ComboBoxComPort.SelectedIndex
+            My.Settings.comPortName = ComboBoxComPort.Text
             My.Settings.decoderIPAdd = TextBoxIpAdd.Text
             My.Settings.rc2Mode = CheckBoxRC2Mode.Checked
             My.Settings.shutdownPasswd = CheckBoxApplicationShutdown.Checked
             My.Settings.startCallGap = NumericUpDownStartCallGap.Value
             My.Settings.Save()
+            Return True
 
         Catch ex As Exception
 
             MsgBox(My.Resources.ConfigString3, MsgBoxStyle.Information, "Config")
+            Return False
         End Try
-    End Sub
+    End Function
 
     Private Sub ButtonCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonCancel.Click
         Me.Close()
     End Sub
 
     ''' <summary>
-    ''' Activated fires each time the form regains focus, so switching away and back reloads saved
-    ''' values over unsaved edits.
+    ''' The saved values are filled in each time the form is shown, not each time it regains
+    ''' focus, so switching away and back keeps unsaved edits.
     ''' </summary>
-    Private Sub FormConfig_Activated(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Activated
+    Private Sub FormConfig_VisibleChanged(ByVal sender As Object, ByVal e As EventArgs) Handles Me.VisibleChanged
+        If Not Visible Then Return
         TextBoxTrackName.Text = My.Settings.trackName
         TextBoxMinLap.Text = My.Settings.lapMin.ToString
         TextBoxMaxLap.Text = My.Settings.lapMax.ToString
@@ -114,10 +119,10 @@ Public Class FormConfig
         Else
             RadioButtonSFBehindOfGrid.Checked = True
         End If
-        ' The index points into the port list read once in New, so if ports appear or vanish it
-        ' can select a different port.
-        If My.Settings.comPortID < ComboBoxComPort.Items.Count Then
-            ComboBoxComPort.SelectedIndex = My.Settings.comPortID
+        ' The port is found by name in the list read once in New, so a port that appears or
+        ' vanishes does not move the selection to another.
+        If ComboBoxComPort.Items.Contains(My.Settings.comPortName) Then
+            ComboBoxComPort.SelectedItem = My.Settings.comPortName
         Else
             ComboBoxComPort.SelectedIndex = -1
         End If

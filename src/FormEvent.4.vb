@@ -220,10 +220,11 @@ Partial Public Class FormEvent
                 ' The final heat count is one Main A of final_heat_max_size_a cars, plus as many
                 ' heats of final_heat_max_size as the rest need. Example: 20 entrants, size_a 10,
                 ' size 8 gives (20 - 10) / 8 = 1.25, ceiling 2, plus 1 = 3 heats. With 6 entrants
-                ' the quotient is -0.5, its ceiling 0, so there is a single heat.
+                ' the quotient is -0.5, its ceiling 0, so there is a single heat; fewer entrants
+                ' still give that single heat.
                 Dim iHeatMax As Integer = CInt(dt.Rows(row)("final_heat_max_size"))
                 '各クラスのヒート数を算出してDBに書き込み
-                Dim iHeatCount As Integer = CInt(Math.Ceiling((dtE.Rows.Count - dt.Rows(row)("final_heat_max_size_a")) / iHeatMax) + 1)
+                Dim iHeatCount As Integer = CInt(Math.Max(Math.Ceiling((dtE.Rows.Count - dt.Rows(row)("final_heat_max_size_a")) / iHeatMax), 0) + 1)
 
 
                 com = FormMain.con.CreateCommand
@@ -466,7 +467,8 @@ Partial Public Class FormEvent
                 Dim iHeatCount As Integer = CInt(Math.Ceiling(iEntryCount / iHeatMax))
 
                 Dim com As SQLiteCommand = FormMain.con.CreateCommand
-                com.CommandText = "update m_class set qf_heat_count=" + iHeatCount.ToString + " where class_name=@class_name"
+                com.CommandText = "update m_class set qf_heat_count=" + iHeatCount.ToString + " where event_id = @event_id and class_name=@class_name"
+                com.Parameters.AddWithValue("@event_id", FormMain.mEvent.EventID)
                 com.Parameters.AddWithValue("@class_name", dt.Rows(row)("class_name").ToString)
                 com.ExecuteNonQuery()
                 com.Dispose()
@@ -622,7 +624,8 @@ Partial Public Class FormEvent
                 Dim iHeatCount As Integer = CInt(Math.Ceiling(iEntryCount / iHeatMax))
 
                 com = FormMain.con.CreateCommand
-                com.CommandText = "update m_class set cp_heat_count=" + iHeatCount.ToString + " where class_name=@class_name"
+                com.CommandText = "update m_class set cp_heat_count=" + iHeatCount.ToString + " where event_id = @event_id and class_name=@class_name"
+                com.Parameters.AddWithValue("@event_id", FormMain.mEvent.EventID)
                 com.Parameters.AddWithValue("@class_name", dt.Rows(row)("class_name").ToString)
                 com.ExecuteNonQuery()
                 com.Dispose()

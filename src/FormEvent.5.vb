@@ -404,7 +404,8 @@ Partial Public Class FormEvent
 
     Private Sub ButtonDriverImport_Click(sender As System.Object, e As System.EventArgs) Handles ButtonDriverImport.Click
 
-        ' A class must be selected here, because SelectedItem is used before any check.
+        ' Without a selected class there is nothing to import into.
+        If ComboBoxDriverClass.SelectedItem Is Nothing Then Exit Sub
         DialogDriverImp.TextBoxClassName.Text = ComboBoxDriverClass.SelectedItem.ToString()
 
         If DialogDriverImp.ShowDialog() = DialogResult.OK Then

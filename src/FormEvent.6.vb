@@ -193,10 +193,10 @@ Partial Public Class FormEvent
         If (MessageBox.Show("イベントを削除しますか？", "", MessageBoxButtons.OKCancel) = Windows.Forms.DialogResult.OK) Then
             FormMain.mEvent.Delete()
         Else
-
+            Exit Sub
         End If
 
-        ' This reset runs after either answer to the prompt.
+        ' This reset runs once the event is deleted.
         Me.UpdateEventDisp()
         Me.TextBoxFirstDay.Text = ""
         Me.ComboBoxFinalRaceCount.SelectedIndex = 0

@@ -135,6 +135,9 @@ Public Class FormHeatEdit
         End Try
     End Sub
 
+    ''' <summary>
+    ''' A failed COMMIT is rolled back and shown, and the form closes as cancelled.
+    ''' </summary>
     Private Sub TrCommit(ByVal pConnection As Data.SQLite.SQLiteConnection)
         Try
             Dim cmd As SQLiteCommand = pConnection.CreateCommand()
@@ -142,6 +145,12 @@ Public Class FormHeatEdit
             cmd.ExecuteNonQuery()
             cmd.Dispose()
         Catch ex As Exception
+            Dim cmd As SQLiteCommand = pConnection.CreateCommand()
+            cmd.CommandText = "ROLLBACK"
+            cmd.ExecuteNonQuery()
+            cmd.Dispose()
+            MsgBox(ex.Message)
+            Me.DialogResult = Windows.Forms.DialogResult.Cancel
         End Try
     End Sub
 
@@ -364,12 +373,17 @@ Public Class FormHeatEdit
             End If
         Next
 
+        ' A driver with MovedFlg set keeps the contested slot, and the others move one place
+        ' down. If none has the flag set, the first of them keeps it.
+        Dim lKept As Boolean = Me.DriverList.Exists(Function(d) d.Heat = pHeat And d.CarNo = pCarNo And d.MovedFlg)
         For i As Integer = 0 To Me.DriverList.Count - 1
             If Me.DriverList.Item(i).Heat = pHeat And Me.DriverList.Item(i).CarNo = pCarNo Then
-                ' A driver with MovedFlg set keeps the contested slot, and the others move one
-                ' place down. If none has the flag set, all of them move to pCarNo+1 together.
                 If Not Me.DriverList.Item(i).MovedFlg Then
-                    Me.DriverList.Item(i).CarNo += 1
+                    If lKept Then
+                        Me.DriverList.Item(i).CarNo += 1
+                    Else
+                        lKept = True
+                    End If
                 End If
             End If
         Next

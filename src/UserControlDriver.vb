@@ -23,8 +23,8 @@ Public Class UserControlDriver
         Set(value As Integer)
             _heat = value
             ' The setter snaps the card onto the grid. For example, heat 3 gives X = 2 * 194 + 12
-            ' = 400.
-            Me.Location = New Point((_heat - 1) * (Me.Size.Width + 12) + 12, Me.Location.Y)
+            ' = 400, moved by the form's scroll offset.
+            Me.Location = New Point((_heat - 1) * (Me.Size.Width + 12) + 12 + FormHeatEdit.AutoScrollPos.X, Me.Location.Y)
             LabelHeat.Text = "H " & _heat.ToString
         End Set
     End Property
@@ -34,7 +34,7 @@ Public Class UserControlDriver
         End Get
         Set(value As Integer)
             _carNo = value
-            Me.Location = New Point(Me.Location.X, (_carNo - 1) * (Me.Size.Height + 6) + 12)
+            Me.Location = New Point(Me.Location.X, (_carNo - 1) * (Me.Size.Height + 6) + 12 + FormHeatEdit.AutoScrollPos.Y)
             LabelCarNo.Text = _carNo.ToString
         End Set
     End Property

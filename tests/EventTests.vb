@@ -140,6 +140,49 @@ Public Class EventTests
             Dim lFinal As DataTable = Query("select final_heat, final_car_no from m_entry where event_id = @p0 order by id", lEvent.EventID)
             Assert.Equal({"Main A", "Main A", "Main A", "Main B", "Main C"}, lFinal.Rows.Cast(Of DataRow).Select(Function(r) r("final_heat").ToString))
             Assert.Equal({"1", "2", "3", "1", "1"}, lFinal.Rows.Cast(Of DataRow).Select(Function(r) r("final_car_no").ToString))
+            ' Fewer entrants than Main A holds still make that one heat.
+            Query("update m_class set final_heat_max_size_a = 10, final_heat_max_size = 2 where event_id = @p0", lEvent.EventID)
+            CallPrivate(Forms.FormEvent, "GroupingFinal")
+            Assert.Equal(1, CInt(Query("select final_heat_count from m_class where event_id = @p0", lEvent.EventID).Rows(0)(0)))
+        End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub RegroupingCountsTheHeatsOfItsOwnEventsClassOnly()
+        OnUi(Sub()
+            Dim lOther As CEvent = NewRaceEvent("Other Cup", 10, "5100001")
+            Dim lBefore As DataRow = Query("select cp_heat_count, qf_heat_count from m_class where event_id = @p0", lOther.EventID).Rows(0)
+            Dim lEvent As CEvent = NewRaceEvent("Regroup Cup", 2, "5200001", "5200002", "5200003", "5200004", "5200005")
+            Query("update m_class set cp_heat_max_size = 2 where event_id = @p0", lEvent.EventID)
+            CallPrivate(Forms.FormEvent, "GroupingQFRe")
+            CallPrivate(Forms.FormEvent, "GroupingCP")
+            Assert.Equal(3, CInt(Query("select cp_heat_count from m_class where event_id = @p0", lEvent.EventID).Rows(0)(0)))
+            Dim lKept As DataRow = Query("select cp_heat_count, qf_heat_count from m_class where event_id = @p0", lOther.EventID).Rows(0)
+            Assert.Equal(lBefore("cp_heat_count"), lKept("cp_heat_count"))
+            Assert.Equal(lBefore("qf_heat_count"), lKept("qf_heat_count"))
+        End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub HeatEditSeparatesDriversSharingACarAndPlacesCardsUnderTheScroll()
+        OnUi(Sub()
+            Dim lEvent As CEvent = NewRaceEvent("Heat Edit Cup", 1, "5300001", "5300002", "5300003", "5300004", "5300005", "5300006", "5300007", "5300008", "5300009")
+            Query("update m_entry set qf_heat = 'Heat 1', qf_car_no = 1 where event_id = @p0 and tp_no in ('5300001', '5300002')", lEvent.EventID)
+            Dim lEdit As FormHeatEdit = Forms.FormHeatEdit
+            lEdit.EventID = lEvent.EventID
+            lEdit.ClassID = 1
+            lEdit.RoundType = CDecoder_Base.RoundCdType.rcQF
+            Try
+                lEdit.Show()
+                Windows.Forms.Application.DoEvents()
+                Dim lCards As List(Of UserControlDriver) = CType(GetType(FormHeatEdit).GetField("DriverList", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(lEdit), List(Of UserControlDriver))
+                Assert.Equal({1, 2, 3}, lCards.Where(Function(c) c.Heat = 1).Select(Function(c) c.CarNo).OrderBy(Function(n) n))
+                lEdit.Panel1.AutoScrollPosition = New Drawing.Point(300, 0)
+                lCards(0).Heat = 5
+                Assert.Equal(4 * (lCards(0).Width + 12) + 12 - 300, lCards(0).Location.X)
+            Finally
+                lEdit.Close()
+            End Try
         End Sub)
     End Sub
 

@@ -50,29 +50,48 @@ Public Class StartTests
             Dim lBefore As Dictionary(Of String, Object) = lSettings.Properties.Cast(Of Configuration.SettingsProperty).ToDictionary(Function(p) p.Name, Function(p) lSettings(p.Name))
             Dim lConfig As FormConfig = Forms.FormConfig
             Try
-                CallPrivate(lConfig, "FormConfig_Activated")
+                lConfig.Show()
                 Dim lTrack As String = lSettings.trackName
                 lConfig.TextBoxTrackName.Text = ""
                 CallPrivate(lConfig, "ButtonOK_Click")
                 Assert.Equal(lTrack, lSettings.trackName)
 
+                ' A lap value that is no number keeps the form open, and coming back to it keeps
+                ' the edits.
                 lConfig.TextBoxTrackName.Text = "Test Circuit"
+                lConfig.TextBoxMinLap.Text = "nine"
+                CallPrivate(lConfig, "ButtonOK_Click")
+                Assert.True(lConfig.Visible)
+                CallPrivate(lConfig, "OnActivated", EventArgs.Empty)
+                Assert.Equal("nine", lConfig.TextBoxMinLap.Text)
+
                 lConfig.TextBoxMinLap.Text = "9"
                 lConfig.ComboBoxSoundRaceStart.SelectedIndex = 2
                 lConfig.RadioButtonSFFrontOfGrid.Checked = True
                 CallPrivate(lConfig, "ButtonOK_Click")
-                lConfig.TextBoxTrackName.Text = ""
-                CallPrivate(lConfig, "FormConfig_Activated")
+                lConfig = Forms.FormConfig
+                lConfig.Show()
                 Assert.Equal("Test Circuit", lConfig.TextBoxTrackName.Text)
                 Assert.Equal("9", lConfig.TextBoxMinLap.Text)
                 Assert.Equal(2, lConfig.ComboBoxSoundRaceStart.SelectedIndex)
                 Assert.True(lSettings.ignoreFirstLapWhenFlagStart)
+
+                ' The port is kept by name when another one comes before it in the list.
+                lConfig.ComboBoxComPort.Items.Clear()
+                lConfig.ComboBoxComPort.Items.AddRange({"/dev/ttyA", "/dev/ttyB"})
+                lConfig.ComboBoxComPort.SelectedIndex = 1
+                CallPrivate(lConfig, "ButtonOK_Click")
+                lConfig = Forms.FormConfig
+                lConfig.ComboBoxComPort.Items.Clear()
+                lConfig.ComboBoxComPort.Items.AddRange({"/dev/ttyA", "/dev/ttyNew", "/dev/ttyB"})
+                Assert.Equal("/dev/ttyB", lConfig.GetComportName())
             Finally
                 ' Config saved the settings: what they were goes back, in memory and saved.
                 For Each lSetting As KeyValuePair(Of String, Object) In lBefore
                     lSettings(lSetting.Key) = lSetting.Value
                 Next
                 lSettings.Save()
+                lConfig.Close()
             End Try
         End Sub)
     End Sub
