@@ -26,18 +26,25 @@ Public Class CStartSound
     End Sub
 
     Public Sub ClearSoundQ()
-        SoundList.Clear()
+        SyncLock SoundList
+            SoundList.Clear()
+        End SyncLock
     End Sub
 
     Public Sub SetSoundQ(pSoundString As String)
-        SoundList.Add(pSoundString)
+        SyncLock SoundList
+            SoundList.Add(pSoundString)
+        End SyncLock
     End Sub
 
     Private Sub PlayStartOrderSoundT()
         PlayLeftCount = SoundList.Count
         While (SoundList.Count > 0)
             PlayStartCall(SoundList(0))
-            SoundList.RemoveAt(0)
+            ' The queue may have been cleared meanwhile.
+            SyncLock SoundList
+                If SoundList.Count > 0 Then SoundList.RemoveAt(0)
+            End SyncLock
             ' Play is asynchronous, so this sleep sets the spacing. For example, startCallGap
             ' 1.5 gives 1500 ms. A call longer than the gap is stopped by the next Play.
             Threading.Thread.Sleep(CInt(My.Settings.startCallGap * 1000))

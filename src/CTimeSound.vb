@@ -53,9 +53,12 @@ Public Class CTimeSound
     Public Sub SetSoundQ(pSoundString As String)
         ' Adds only while the count is at most 5, so the queue holds up to 6 readouts and
         ' later ones are dropped.
-        If SoundList.Count <= 5 Then
-            SoundList.Add(pSoundString)
-        End If
+        ' The permanent thread removes from the list, so both change it under its lock.
+        SyncLock SoundList
+            If SoundList.Count <= 5 Then
+                SoundList.Add(pSoundString)
+            End If
+        End SyncLock
     End Sub
 
     Public Sub PlayPassSound()
@@ -83,9 +86,11 @@ Public Class CTimeSound
         Dim soundFilePass As String
         soundFilePass = "wave/beep.wav"
         If System.IO.File.Exists(soundFilePass) Then
-            PlayerCommon.SoundLocation = soundFilePass
-            PlayerCommon.Load()
-            PlayerCommon.PlaySync()
+            SyncLock PlayerCommon
+                PlayerCommon.SoundLocation = soundFilePass
+                PlayerCommon.Load()
+                PlayerCommon.PlaySync()
+            End SyncLock
         End If
         _NowPlay = False
     End Sub
@@ -103,9 +108,11 @@ Public Class CTimeSound
         Dim soundFilePass As String
         soundFilePass = "wave/" & Lang & "/start.wav"
         If System.IO.File.Exists(soundFilePass) Then
-            PlayerCommon.SoundLocation = soundFilePass
-            PlayerCommon.Load()
-            PlayerCommon.PlaySync()
+            SyncLock PlayerCommon
+                PlayerCommon.SoundLocation = soundFilePass
+                PlayerCommon.Load()
+                PlayerCommon.PlaySync()
+            End SyncLock
         End If
         _NowPlay = False
     End Sub
@@ -119,9 +126,11 @@ Public Class CTimeSound
         Dim soundFilePass As String
         soundFilePass = "wave/TrackOpen.wav"
         If System.IO.File.Exists(soundFilePass) Then
-            PlayerCommon.SoundLocation = soundFilePass
-            PlayerCommon.Load()
-            PlayerCommon.PlaySync()
+            SyncLock PlayerCommon
+                PlayerCommon.SoundLocation = soundFilePass
+                PlayerCommon.Load()
+                PlayerCommon.PlaySync()
+            End SyncLock
         End If
         _NowPlay = False
     End Sub
@@ -147,9 +156,11 @@ Public Class CTimeSound
 
         soundFilePass = "wave/start3countdown.wav"
         If System.IO.File.Exists(soundFilePass) Then
-            PlayerCommon.SoundLocation = soundFilePass
-            PlayerCommon.Load()
-            PlayerCommon.PlaySync()
+            SyncLock PlayerCommon
+                PlayerCommon.SoundLocation = soundFilePass
+                PlayerCommon.Load()
+                PlayerCommon.PlaySync()
+            End SyncLock
         End If
         _NowPlay = False
     End Sub
@@ -159,9 +170,11 @@ Public Class CTimeSound
 
         soundFilePass = "wave/start.wav"
         If System.IO.File.Exists(soundFilePass) Then
-            PlayerCommon.SoundLocation = soundFilePass
-            PlayerCommon.Load()
-            PlayerCommon.PlaySync()
+            SyncLock PlayerCommon
+                PlayerCommon.SoundLocation = soundFilePass
+                PlayerCommon.Load()
+                PlayerCommon.PlaySync()
+            End SyncLock
         End If
         _NowPlay = False
     End Sub
@@ -172,9 +185,11 @@ Public Class CTimeSound
 
         soundFilePass = "wave/start2.wav"
         If System.IO.File.Exists(soundFilePass) Then
-            PlayerCommon.SoundLocation = soundFilePass
-            PlayerCommon.Load()
-            PlayerCommon.PlaySync()
+            SyncLock PlayerCommon
+                PlayerCommon.SoundLocation = soundFilePass
+                PlayerCommon.Load()
+                PlayerCommon.PlaySync()
+            End SyncLock
         End If
         _NowPlay = False
     End Sub
@@ -184,9 +199,11 @@ Public Class CTimeSound
 
         soundFilePass = "wave/start3.wav"
         If System.IO.File.Exists(soundFilePass) Then
-            PlayerCommon.SoundLocation = soundFilePass
-            PlayerCommon.Load()
-            PlayerCommon.PlaySync()
+            SyncLock PlayerCommon
+                PlayerCommon.SoundLocation = soundFilePass
+                PlayerCommon.Load()
+                PlayerCommon.PlaySync()
+            End SyncLock
         End If
         _NowPlay = False
     End Sub
@@ -206,9 +223,11 @@ Public Class CTimeSound
         Dim soundFilePass As String
         soundFilePass = "wave/" & Lang & "/" & "timeup.wav"
         If System.IO.File.Exists(soundFilePass) Then
-            PlayerCommon.SoundLocation = soundFilePass
-            PlayerCommon.Load()
-            PlayerCommon.PlaySync()
+            SyncLock PlayerCommon
+                PlayerCommon.SoundLocation = soundFilePass
+                PlayerCommon.Load()
+                PlayerCommon.PlaySync()
+            End SyncLock
         End If
         _NowPlay = False
     End Sub
@@ -223,8 +242,10 @@ Public Class CTimeSound
 
         Dim soundFilePass As String = "wave/" & Lang & "/" & pMin.ToString & "min_to_go.wav"
         If System.IO.File.Exists(soundFilePass) Then
-            PlayerCommon.SoundLocation = soundFilePass
-            PlayerCommon.Load()
+            SyncLock PlayerCommon
+                PlayerCommon.SoundLocation = soundFilePass
+                PlayerCommon.Load()
+            End SyncLock
             Dim WorkThread As New Threading.Thread(AddressOf Me.SayMinToGoT)
             WorkThread.Start()
         Else
@@ -233,20 +254,29 @@ Public Class CTimeSound
     End Sub
 
     Public Sub SayMinToGoT()
-        PlayerCommon.PlaySync()
+        SyncLock PlayerCommon
+            PlayerCommon.PlaySync()
+        End SyncLock
         _NowPlay = False
     End Sub
 
     ''' <summary>
     ''' Takes Count once per pass and always plays and removes index 0, so entries added during
-    ''' a pass wait for the next one. It polls every 20 ms.
+    ''' a pass wait for the next one. It polls every 20 ms. A readout that cannot be played is
+    ''' dropped and the thread goes on.
     ''' </summary>
     Private Sub PlaySoundT()
         Try
             While True
                 For ii As Integer = 0 To SoundList.Count - 1
-                    PlaySound(SoundList(0))
-                    SoundList.RemoveAt(0)
+                    Try
+                        PlaySound(SoundList(0))
+                    Catch ex As Exception When Not TypeOf ex Is Threading.ThreadAbortException
+                        _NowPlay = False
+                    End Try
+                    SyncLock SoundList
+                        SoundList.RemoveAt(0)
+                    End SyncLock
                 Next
                 Threading.Thread.Sleep(20)
             End While
@@ -319,7 +349,7 @@ Public Class CTimeSound
 
                 ' 情報を修正する
                 Dim bw As New BinaryWriter(snd3)
-                Dim riffsize As Integer = CInt(snd3.Length)
+                Dim riffsize As Integer = CInt(snd3.Length) - 8
                 bw.Seek(4, SeekOrigin.Begin)
                 bw.Write(riffsize)
                 ' The data chunk now covers both sample blocks, for example 8000 + 6000 =
@@ -330,9 +360,11 @@ Public Class CTimeSound
 
                 ' 連結後の音声再生
                 snd3.Position = 0
-                Me.PlayerCommon.Stream = snd3
-                Me.PlayerCommon.Load()
-                Me.PlayerCommon.PlaySync()
+                SyncLock PlayerCommon
+                    Me.PlayerCommon.Stream = snd3
+                    Me.PlayerCommon.Load()
+                    Me.PlayerCommon.PlaySync()
+                End SyncLock
                 ' Streams are disposed only after PlaySync returns, since the player reads
                 ' from snd3.
                 snd1.Dispose()

@@ -26,7 +26,20 @@ Public Class SoundTests
             ' One data chunk: the seconds digit's samples, then the tenths digit's.
             Assert.Equal(lSeconds.Length - 44 + lTenths.Length - 44, BitConverter.ToInt32(lClip, 40))
             Assert.Equal(lSeconds.Skip(44).Concat(lTenths.Skip(44)), lClip.Skip(44))
-            Assert.Equal(lClip.Length, BitConverter.ToInt32(lClip, 4))
+            ' The RIFF size counts what follows its own eight bytes.
+            Assert.Equal(lClip.Length - 8, BitConverter.ToInt32(lClip, 4))
+        End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ReadoutThreadDropsATimeItCannotReadAndPlaysTheNext()
+        OnUi(Sub()
+            Dim lMain As FormMain = Home.Main
+            Dim lTimeSound As New CTimeSound()
+            ' A time written with a decimal comma has no '.' to split on.
+            lTimeSound.SetSoundQ("83,456")
+            lTimeSound.SetSoundQ("83.456")
+            Assert.True(WaitFor(Function() Player(lTimeSound, "PlayerCommon").Stream IsNot Nothing))
         End Sub)
     End Sub
 
