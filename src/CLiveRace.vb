@@ -125,7 +125,7 @@ Public Class CLiveRace
         Dim postString As String
 
 
-        postString = "&key=" & pwd & "&sid=" & pSid & "&eventCD=" & pEventCD & "&classCD=" & pClassCD & "&heatName=" & pHeatName & "&resultBody=" & pResultBody 'POSTするQuery
+        postString = "&key=" & pwd & "&sid=" & pSid & "&eventCD=" & pEventCD & "&classCD=" & pClassCD & "&heatName=" & WebUtility.UrlEncode(pHeatName) & "&resultBody=" & WebUtility.UrlEncode(pResultBody) 'POSTするQuery
 
         Dim wc As New WebClient
 

@@ -57,10 +57,10 @@ Public Class CLogger
         Dim inputData As String
         inputData = "host_name=" + mPCInfo.HostName + "&pg_status=" + pPGStat + "&key=" + key + "&sid=" + mPCInfo.SID + _
             "&cpu_name=" + mPCInfo.CPUName + "&os_name=" + mPCInfo.OSName + "&cult_name=" + mPCInfo.CurrentCultureName + "&total_mem=" + mPCInfo.TotalPhysicalMemory.ToString + _
-            "&available_mem=" + mPCInfo.AvailablePhysicalMemory.ToString + "&window_size=" + mPCInfo.WindowSize + "&memo=" + pMemo + _
+            "&available_mem=" + mPCInfo.AvailablePhysicalMemory.ToString + "&window_size=" + mPCInfo.WindowSize + "&memo=" + WebUtility.UrlEncode(pMemo) + _
             "&pg_ver=" + My.Application.Info.Version.ToString + "&type=" + pgMode + "&decoder_id=0&first_date=" + mLicense.FirstDate + _
             "&cnt_driver=" + GetCntDriver().ToString + "&cnt_run=" + GetCntRun().ToString + "&cnt_lap=" + GetCntLap().ToString + _
-            "&user_name=" + mLicense.UserName + "&license_plan=" + mLicense.LicensePlan + "&expire_date=" + mLicense.ExpireDate + _
+            "&user_name=" + WebUtility.UrlEncode(mLicense.UserName) + "&license_plan=" + mLicense.LicensePlan + "&expire_date=" + mLicense.ExpireDate + _
             "&track_name=" + My.Settings.trackName.Replace("&", "and")
         Dim wc As System.Net.WebClient = New System.Net.WebClient
         wc.Encoding = encode

@@ -69,7 +69,11 @@ Public Class CMailSender
             For ii As Integer = 0 To All_Count - 1
                 ' The ID is dequeued before sending and is not re-queued when SendMail returns
                 ' False.
-                SendMail(MailQ.Dequeue)
+                Dim lSessionID As Integer
+                SyncLock MailQ
+                    lSessionID = MailQ.Dequeue
+                End SyncLock
+                SendMail(lSessionID)
 
             Next
             result = All_Count
@@ -87,7 +91,10 @@ Public Class CMailSender
     End Sub
 
     Public Sub SetMailQ(pSessionID As Integer)
-        MailQ.Enqueue(pSessionID)
+        ' The worker dequeues on its own thread, so both change the queue under its lock.
+        SyncLock MailQ
+            MailQ.Enqueue(pSessionID)
+        End SyncLock
     End Sub
 
     ''' <summary>
@@ -127,12 +134,12 @@ Public Class CMailSender
             mail_body = mDB.GetLapBody(pSesionID)
             ' mail_text is the header immediately followed by the body, with no separator
             ' added.
-            Dim data As String = "to=" & mail_to & _
-                                "&from=" & from & _
+            Dim data As String = "to=" & WebUtility.UrlEncode(mail_to) & _
+                                "&from=" & WebUtility.UrlEncode(from) & _
                                 "&key=" & key & _
-                                "&mail_subject=" & mail_subject & _
+                                "&mail_subject=" & WebUtility.UrlEncode(mail_subject) & _
                                 "&cult=" & mCultureName & _
-                                "&mail_text=" & mail_header & mail_body
+                                "&mail_text=" & WebUtility.UrlEncode(mail_header & mail_body)
 
             Dim client As New WebClient
             ' The posted text is encoded as UTF-8.

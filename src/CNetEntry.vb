@@ -27,8 +27,8 @@ Public Class CNetEntry
         postString = "key=" & pwd _
                         & "&sId=" & mSID _
                         & "&eventId=" & pEventInfo.eventId.ToString() _
-                        & "&eventName=" & pEventInfo.eventName _
-                        & "&firstDate=" & pEventInfo.firstDate.ToString _
+                        & "&eventName=" & WebUtility.UrlEncode(pEventInfo.eventName) _
+                        & "&firstDate=" & WebUtility.UrlEncode(pEventInfo.firstDate.ToString) _
                         & "&eventDates=" & pEventInfo.eventDates.ToString
 
         Dim wc As New WebClient

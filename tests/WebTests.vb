@@ -63,10 +63,10 @@ Public Class WebTests
             IO.Directory.CreateDirectory(IO.Path.Combine(lCsv, "1"))
             IO.File.WriteAllText(IO.Path.Combine(lCsv, "classInfo.txt"), "#Class Info File" & vbTab & "v" & vbCrLf & "Junior" & vbTab & "1" & vbCrLf)
             IO.File.WriteAllText(IO.Path.Combine(lCsv, "eventInfo.txt"), "#Event Info File" & vbCrLf)
-            IO.File.WriteAllText(IO.Path.Combine(lCsv, "1", "QF1_Heat1.csv"), "P1,1,Driver 1,5" & vbCrLf)
+            IO.File.WriteAllText(IO.Path.Combine(lCsv, "1", "QF1_Heat1.csv"), "P1,1,Driver 1 & Co+1,5" & vbCrLf)
             Dim lRace As New CLiveRace()
             Assert.True(lRace.SendRaceResult("0098"))
-            Assert.Equal("P1,1,Driver 1,5" & vbCrLf, IO.File.ReadAllText(IO.Path.Combine(mFolder, "live", "0098", "1", "QF1_Heat1.csv")))
+            Assert.Equal("P1,1,Driver 1 & Co+1,5" & vbCrLf, IO.File.ReadAllText(IO.Path.Combine(mFolder, "live", "0098", "1", "QF1_Heat1.csv")))
             Assert.True(lRace.DeleteResult("0098"))
             Assert.False(IO.Directory.Exists(IO.Path.Combine(mFolder, "live", "0098")))
         End Sub)
@@ -76,7 +76,7 @@ Public Class WebTests
     Public Sub WebEntryOpenSendsTheEventInfo()
         OnUi(Sub()
             CallPrivate(Forms.FormEvent, "ButtonEntryOpen_Click")
-            Assert.Contains("&eventId=1&eventName=test event name&", IO.File.ReadAllText(IO.Path.Combine(mFolder, "entry", "1.txt")))
+            Assert.Contains("&eventId=1&eventName=test+event+name&", IO.File.ReadAllText(IO.Path.Combine(mFolder, "entry", "1.txt")))
         End Sub)
     End Sub
 

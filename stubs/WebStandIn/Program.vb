@@ -28,19 +28,14 @@ Module Program
     End Sub
 
     ''' <summary>
-    ''' The bodies are form fields joined with "&amp;", not URL-encoded; resultBody is the last field
-    ''' and may hold any text, so it takes the rest of the body.
+    ''' The bodies are URL-encoded form fields joined with "&amp;".
     ''' </summary>
     Public Function ParseFields(ByVal pBody As String) As Dictionary(Of String, String)
         Dim lFields As New Dictionary(Of String, String)
-        Dim lRest As String = pBody
-        Do While lRest <> ""
-            Dim lAmp As Integer = lRest.IndexOf("&"c)
-            Dim lPart As String = If(lAmp < 0 OrElse lRest.StartsWith("resultBody="), lRest, lRest.Substring(0, lAmp))
-            lRest = If(lPart.Length >= lRest.Length, "", lRest.Substring(lPart.Length + 1))
+        For Each lPart As String In pBody.Split("&"c)
             Dim lEq As Integer = lPart.IndexOf("="c)
-            If lEq > 0 Then lFields(lPart.Substring(0, lEq)) = lPart.Substring(lEq + 1)
-        Loop
+            If lEq > 0 Then lFields(lPart.Substring(0, lEq)) = Net.WebUtility.UrlDecode(lPart.Substring(lEq + 1))
+        Next
         Return lFields
     End Function
 
