@@ -21,6 +21,10 @@ Public Class FormConfig
         If ComboBoxComPort.Items.Contains(My.Settings.comPortName) Then
             ComboBoxComPort.SelectedItem = My.Settings.comPortName
             f = ComboBoxComPort.Text
+        ElseIf My.Settings.comPortName = "" And My.Settings.comPortID < ComboBoxComPort.Items.Count Then
+            ' Until a port name has been saved, the saved index selects the port.
+            ComboBoxComPort.SelectedIndex = My.Settings.comPortID
+            f = ComboBoxComPort.Text
         Else
             ComboBoxComPort.SelectedIndex = -1
 
@@ -123,6 +127,8 @@ Public Class FormConfig
         ' vanishes does not move the selection to another.
         If ComboBoxComPort.Items.Contains(My.Settings.comPortName) Then
             ComboBoxComPort.SelectedItem = My.Settings.comPortName
+        ElseIf My.Settings.comPortName = "" And My.Settings.comPortID < ComboBoxComPort.Items.Count Then
+            ComboBoxComPort.SelectedIndex = My.Settings.comPortID
         Else
             ComboBoxComPort.SelectedIndex = -1
         End If

@@ -48,12 +48,15 @@ Public Class SerialPort
         mThread.Start(mIn)
     End Sub
 
+    ''' <summary>
+    ''' The reading stream is left to the reader thread, which closes it once its read returns:
+    ''' closed under a blocked read, its file number could be reused by another file and read.
+    ''' </summary>
     Public Sub Close()
         Dim lIn As IO.FileStream = mIn
         mIn = Nothing
         If lIn Is Nothing Then Return
         mOut.Dispose()
-        lIn.Dispose()
         SyncLock mLock
             mBuffer.Clear()
         End SyncLock
@@ -70,6 +73,8 @@ Public Class SerialPort
                     Continue Do
                 End If
                 SyncLock mLock
+                    ' What a reader of a closed port still reads is not this port's.
+                    If mIn IsNot lStream Then Exit Do
                     mBuffer.Append(Text.Encoding.GetEncoding(28591).GetString(lBytes, 0, n))
                     Threading.Monitor.PulseAll(mLock)
                 End SyncLock
@@ -77,7 +82,9 @@ Public Class SerialPort
                 RaiseEvent DataReceived(Me, lArgs)
             Loop While mIn Is lStream
         Catch ex As Exception
-            ' The stream was closed under the read: the port is closed.
+            ' The device went away under the read: the port is closed.
+        Finally
+            lStream.Dispose()
         End Try
     End Sub
 
