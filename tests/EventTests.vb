@@ -120,6 +120,9 @@ Public Class EventTests
             Assert.Equal("タカハシ", lRows.Rows(2)("driver_memo"))
             Assert.Equal("Tanaka Shiro", lRows.Rows(3)("driver_name"))
             Assert.Equal("Team Blue", lRows.Rows(3)("driver_team"))
+            ' Import with no class selected does nothing.
+            Forms.FormEvent.ComboBoxDriverClass.SelectedIndex = -1
+            CallPrivate(Forms.FormEvent, "ButtonDriverImport_Click")
             ' A file that cannot be opened leaves the class's entries as they were.
             Assert.ThrowsAny(Of Exception)(Sub() Call New CRaceDriver().DriverListImport(FormMain.con, lEvent.EventID, 1, IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid.ToString("N") & ".txt")))
             Assert.Equal(4, Query("select * from m_entry where event_id = @p0", lEvent.EventID).Rows.Count)
