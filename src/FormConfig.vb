@@ -123,15 +123,8 @@ Public Class FormConfig
         Else
             RadioButtonSFBehindOfGrid.Checked = True
         End If
-        ' The port is found by name in the list read once in New, so a port that appears or
-        ' vanishes does not move the selection to another.
-        If ComboBoxComPort.Items.Contains(My.Settings.comPortName) Then
-            ComboBoxComPort.SelectedItem = My.Settings.comPortName
-        ElseIf My.Settings.comPortName = "" And My.Settings.comPortID < ComboBoxComPort.Items.Count Then
-            ComboBoxComPort.SelectedIndex = My.Settings.comPortID
-        Else
-            ComboBoxComPort.SelectedIndex = -1
-        End If
+        ' Selects the saved port in the list read once in New.
+        GetComportName()
         TextBoxIpAdd.Text = My.Settings.decoderIPAdd
         CheckBoxRC2Mode.Checked = My.Settings.rc2Mode
         CheckBoxApplicationShutdown.Checked = My.Settings.shutdownPasswd
