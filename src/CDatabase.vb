@@ -39,9 +39,9 @@ Public Class CDatabase
 
         _appMode = pMode
         Select Case AppMode
-            Case 0
+            Case CDecoder_Base.AppModeType.amPractice
                 DBFileName = "lap2"
-            Case 1
+            Case CDecoder_Base.AppModeType.amRace
                 DBFileName = "race2"
         End Select
 
@@ -190,7 +190,7 @@ Public Class CDatabase
 
 
         Select Case AppMode
-            Case 0
+            Case CDecoder_Base.AppModeType.amPractice
 
                 Command = _connection.CreateCommand
                 Command.CommandText = "create table m_tp(tp_no text primary key, driver_name text, " & _
@@ -199,7 +199,7 @@ Public Class CDatabase
                 Command.ExecuteNonQuery()
                 Command.Dispose()
 
-            Case 1
+            Case CDecoder_Base.AppModeType.amRace
 
                 Command = _connection.CreateCommand
                 Command.CommandText = "create table m_entry(id integer primary key, event_id integer, class_id integer, tp_no text, driver_name text, " & _
@@ -281,9 +281,9 @@ Public Class CDatabase
         ' two statements must stay the same. Marking the file 122 stops the step from running
         ' again, which would fail because the index already exists.
         Select Case AppMode
-            Case 0
+            Case CDecoder_Base.AppModeType.amPractice
 
-            Case 1
+            Case CDecoder_Base.AppModeType.amRace
                 Command = Me.Connection.CreateCommand
                 Command.CommandText = "CREATE INDEX idx_m_car_no_event_id ON m_car_no(event_id);"
                 Command.ExecuteNonQuery()
@@ -319,8 +319,8 @@ Public Class CDatabase
             Command.Dispose()
 
             Select Case AppMode
-                Case 0
-                Case 1
+                Case CDecoder_Base.AppModeType.amPractice
+                Case CDecoder_Base.AppModeType.amRace
 
             End Select
             SetParam("DBVer", "120")
@@ -329,8 +329,8 @@ Public Class CDatabase
         If LDBVer < 121 Then
 
             Select Case AppMode
-                Case 0
-                Case 1
+                Case CDecoder_Base.AppModeType.amPractice
+                Case CDecoder_Base.AppModeType.amRace
 
                     Command = _connection.CreateCommand
                     Command.CommandText = "alter table result_best add column cont2_best_lap integer"
@@ -345,9 +345,9 @@ Public Class CDatabase
 
         If LDBVer < 122 Then
             Select Case AppMode
-                Case 0
+                Case CDecoder_Base.AppModeType.amPractice
 
-                Case 1
+                Case CDecoder_Base.AppModeType.amRace
                     Command = Me.Connection.CreateCommand
                     Command.CommandText = "CREATE INDEX idx_m_car_no_event_id ON m_car_no(event_id);"
                     Command.ExecuteNonQuery()
@@ -619,7 +619,7 @@ Public Class CDatabase
         Command.Dispose()
 
         Select Case AppMode
-            Case 0
+            Case CDecoder_Base.AppModeType.amPractice
 
                 Command = _connection.CreateCommand
                 Command.CommandText = "delete from session_d"
@@ -636,7 +636,7 @@ Public Class CDatabase
                 Command.ExecuteNonQuery()
                 Command.Dispose()
 
-            Case 1
+            Case CDecoder_Base.AppModeType.amRace
 
         End Select
 
@@ -666,7 +666,7 @@ Public Class CDatabase
             lastSessionID = GetLastSessionId(pMonth)
 
             Select Case AppMode
-                Case 0
+                Case CDecoder_Base.AppModeType.amPractice
 
                     Command = _connection.CreateCommand
                     Command.CommandText = "delete from session_d where session_id <= " + lastSessionID.ToString
@@ -678,7 +678,7 @@ Public Class CDatabase
                     Command.ExecuteNonQuery()
                     Command.Dispose()
 
-                Case 1
+                Case CDecoder_Base.AppModeType.amRace
 
             End Select
 
@@ -873,7 +873,7 @@ Public Class CDatabase
         Dim retVal As String = ""
 
         Select Case AppMode
-            Case 0
+            Case CDecoder_Base.AppModeType.amPractice
 
                 If pSessionID = 0 Then
                     Return My.Settings.mailAddress
@@ -894,7 +894,7 @@ Public Class CDatabase
 
                 End If
 
-            Case 1
+            Case CDecoder_Base.AppModeType.amRace
 
         End Select
 
@@ -911,7 +911,7 @@ Public Class CDatabase
         Dim retVal As String = ""
 
         Select Case AppMode
-            Case 0
+            Case CDecoder_Base.AppModeType.amPractice
 
                 If pSessionID = 0 Then
                     retVal = "TP Num: #XXXXXXX" + vbCrLf + _
@@ -998,7 +998,7 @@ Public Class CDatabase
 
                 End If
 
-            Case 1
+            Case CDecoder_Base.AppModeType.amRace
         End Select
         retVal = retVal + vbCrLf
         Return retVal
@@ -1031,7 +1031,7 @@ Public Class CDatabase
 
         Select Case AppMode
 
-            Case 0
+            Case CDecoder_Base.AppModeType.amPractice
 
                 If pSessionID = 0 Then
                     Return "LAP 001  00:00.000   0.000" + vbCrLf + _
@@ -1089,7 +1089,7 @@ Public Class CDatabase
 
                 End If
 
-            Case 1
+            Case CDecoder_Base.AppModeType.amRace
 
         End Select
 

@@ -46,7 +46,7 @@ Public Class CResult
         ' Every ordering ends with e.id, so ties and drivers without times keep entry order. A
         ' race type not listed below is ordered by e.id only.
         Dim orderby As String = ""
-        If pRoundCD = 2 Then
+        If pRoundCD = CDecoder_Base.RoundCdType.rcFinal Then
             ' "heat is null asc" puts rows with a heat ahead of rows without one, since the null
             ' test gives 0 before 1.
             orderby = "heat is null asc, heat, "
@@ -97,7 +97,7 @@ Public Class CResult
         With _dataTableResult
             ' Within heats, Pos is the last character of the heat plus the running place, so the
             ' third row of heat "A" gets "A3". Rows without a heat get no position.
-            If pRoundCD = 2 Then
+            If pRoundCD = CDecoder_Base.RoundCdType.rcFinal Then
                 Dim lastheat As Integer = 0
                 Dim CurrentHeat As String = ""
                 For i As Integer = 0 To .Rows.Count - 1
@@ -142,8 +142,8 @@ Public Class CResult
     Public Sub SummaryResultByRoundTotal(ByVal pEventID As Integer, ByVal pClassID As Integer, ByVal pRoundCD As Integer, ByVal pRaceType As CRaceClass.RaceType)
         Dim sql As String
         Dim orderby As String = ""
-        If pRoundCD = 2 Then
-            ' final_heat groups the standings before the race-type key when pRoundCD is 2.
+        If pRoundCD = CDecoder_Base.RoundCdType.rcFinal Then
+            ' final_heat groups the standings before the race-type key when pRoundCD is rcFinal.
             orderby = "final_heat, "
         End If
         Select Case pRaceType

@@ -4,7 +4,7 @@ Partial Public Class FormEvent
 #Region "order updater"
 
     ''' <summary>
-    ''' Copies each entry's race_column value into prev_column, reading entries by id. For target 0
+    ''' Copies each entry's race_column value into prev_column, reading entries by id. For TargetGrid.cp
     ''' both names are cp_order, so each row is rewritten with its own value.
     ''' </summary>
     Private Sub SetOrderUntouched(pTarget As Integer, pClassId As Integer)
@@ -14,15 +14,15 @@ Partial Public Class FormEvent
         Dim out_put As DataTable
         Dim sql As String
 
-        ' Targets are 0, 1 and 2. Any other value leaves the column names empty.
+        ' Targets are cp, qf and final. Any other value leaves the column names empty.
         Select Case pTarget
-            Case 0
+            Case TargetGrid.cp
                 race_column = "cp_order"
                 prev_column = "cp_order"
-            Case 1
+            Case TargetGrid.qf
                 race_column = "cp_order"
                 prev_column = "qf_order"
-            Case 2
+            Case TargetGrid.final
                 race_column = "qf_order"
                 prev_column = "final_order"
         End Select
@@ -56,11 +56,11 @@ Partial Public Class FormEvent
         Dim sql As String
 
         Select Case pTarget
-            Case 0
+            Case TargetGrid.cp
                 race_column = "cp_order"
-            Case 1
+            Case TargetGrid.qf
                 race_column = "qf_order"
-            Case 2
+            Case TargetGrid.final
                 race_column = "final_order"
         End Select
 
@@ -104,11 +104,11 @@ Partial Public Class FormEvent
         Dim sql As String
 
         Select Case pTarget
-            Case 0
+            Case TargetGrid.cp
                 race_column = "cp_order"
-            Case 1
+            Case TargetGrid.qf
                 race_column = "qf_order"
-            Case 2
+            Case TargetGrid.final
                 race_column = "final_order"
         End Select
 
@@ -156,11 +156,11 @@ Partial Public Class FormEvent
         Dim sql As String
 
         Select Case pTarget
-            Case 0
+            Case TargetGrid.cp
                 race_column = "cp_order"
-            Case 1
+            Case TargetGrid.qf
                 race_column = "qf_order"
-            Case 2
+            Case TargetGrid.final
                 race_column = "final_order"
         End Select
 
@@ -201,11 +201,11 @@ Partial Public Class FormEvent
         Dim sql As String
 
         Select Case pTarget
-            Case 0
+            Case TargetGrid.cp
                 race_column = "cp_order"
-            Case 1
+            Case TargetGrid.qf
                 race_column = "qf_order"
-            Case 2
+            Case TargetGrid.final
                 race_column = "final_order"
         End Select
 
@@ -247,11 +247,11 @@ Partial Public Class FormEvent
         Dim sql As String
 
         Select Case pTarget
-            Case 0
+            Case TargetGrid.cp
                 race_column = "cp_order"
-            Case 1
+            Case TargetGrid.qf
                 race_column = "qf_order"
-            Case 2
+            Case TargetGrid.final
                 race_column = "final_order"
         End Select
 
@@ -310,11 +310,11 @@ Partial Public Class FormEvent
         Dim cmd As SQLiteCommand
 
         Select Case pTarget
-            Case 0
+            Case TargetGrid.cp
                 race_column = "cp_order"
-            Case 1
+            Case TargetGrid.qf
                 race_column = "qf_order"
-            Case 2
+            Case TargetGrid.final
                 race_column = "final_order"
         End Select
 
@@ -351,11 +351,11 @@ Partial Public Class FormEvent
         Dim cmd As SQLiteCommand
 
         Select Case pTarget
-            Case 0
+            Case TargetGrid.cp
                 race_column = "cp_order"
-            Case 1
+            Case TargetGrid.qf
                 race_column = "qf_order"
-            Case 2
+            Case TargetGrid.final
                 race_column = "final_order"
         End Select
 
@@ -383,11 +383,11 @@ Partial Public Class FormEvent
         Dim cmd As SQLiteCommand
 
         Select Case pTarget
-            Case 0
+            Case TargetGrid.cp
                 race_column = "cp_grid_order"
-            Case 1
+            Case TargetGrid.qf
                 race_column = "qf_grid_order"
-            Case 2
+            Case TargetGrid.final
                 race_column = "final_grid_order"
         End Select
 

@@ -514,7 +514,7 @@ Partial Public Class FormMain
                                    mClassId)
         ' Drivers are ordered by points over the effective round count before the heats are
         ' rebuilt.
-        FormEvent.SetOrderPointLapAndTime(1, _
+        FormEvent.SetOrderPointLapAndTime(FormEvent.TargetGrid.qf, _
                                mClassId, _
                                ComboBoxPointRoundEffective.SelectedIndex + 1, _
                                0)

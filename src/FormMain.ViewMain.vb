@@ -144,40 +144,40 @@ Partial Public Class FormMain
 
             For i As Integer = 0 To dataTableMain.Rows.Count - 1
                 ' Pos comes from GetPos, and NPosB from the GetNewPos function chosen by grid
-                ' order. Orders 10 and 11 use the row index instead. Any other order leaves both
+                ' order. FinalPoint and FinalLapAndTime use the row index instead. Any other order leaves both
                 ' as ''.
                 Select Case mEvent.CurrentGridOrder
-                    Case 3
+                    Case CRaceClass.GridOrder.PointLapAndTime
                         dataTableMain.Rows(i)("Pos") = GetPos(dataTableMain.Rows(i)("TPNum")).ToString
                         dataTableMain.Rows(i)("NPosB") = GetNewPosPoint(dataTableMain.Rows(i)("FLaps"), dataTableMain.Rows(i)("FRunTime")).ToString
                         '2010.05.21 Renewal↓
-                    Case 8
+                    Case CRaceClass.GridOrder.PointGLap
                         dataTableMain.Rows(i)("Pos") = GetPos(dataTableMain.Rows(i)("TPNum")).ToString
                         dataTableMain.Rows(i)("NPosB") = GetNewPosGCup(dataTableMain.Rows(i)("G Lap")).ToString
                         '2010.05.21 Renewal↑
                         '2014.06.04 add↓
-                    Case 9
+                    Case CRaceClass.GridOrder.PointBestLap
                         dataTableMain.Rows(i)("Pos") = GetPos(dataTableMain.Rows(i)("TPNum")).ToString
                         dataTableMain.Rows(i)("NPosB") = GetNewPosBestLapPoint(dataTableMain.Rows(i)("Best Lap")).ToString
                         '2014.06.04 add↑
-                    Case 0
+                    Case CRaceClass.GridOrder.BestLap
                         dataTableMain.Rows(i)("Pos") = GetPos(dataTableMain.Rows(i)("TPNum")).ToString
 
                         dataTableMain.Rows(i)("NPosB") = GetNewPosBL(dataTableMain.Rows(i)("Best Lap")).ToString
-                    Case 1
+                    Case CRaceClass.GridOrder.CBest3Lap
                         dataTableMain.Rows(i)("Pos") = GetPos(dataTableMain.Rows(i)("TPNum")).ToString
 
                         dataTableMain.Rows(i)("NPosB") = GetNewPosCont3(dataTableMain.Rows(i)("Cont3")).ToString
-                    Case 2
+                    Case CRaceClass.GridOrder.LapAndTime
                         dataTableMain.Rows(i)("Pos") = GetPos(dataTableMain.Rows(i)("TPNum")).ToString
                         dataTableMain.Rows(i)("NPosB") = GetNewPosBestTime(dataTableMain.Rows(i)("FLaps"), dataTableMain.Rows(i)("FRunTime")).ToString
-                    Case 10
+                    Case CRaceClass.GridOrder.FinalPoint
                         dataTableMain.Rows(i)("Pos") = i.ToString
                         dataTableMain.Rows(i)("NPosB") = i.ToString
-                    Case 11
+                    Case CRaceClass.GridOrder.FinalLapAndTime
                         dataTableMain.Rows(i)("Pos") = i.ToString
                         dataTableMain.Rows(i)("NPosB") = i.ToString
-                    Case 5
+                    Case CRaceClass.GridOrder.Untouched
                         If mEvent.CurrentRaceType = CRaceClass.RaceType.BestLap Then
                             dataTableMain.Rows(i)("Pos") = GetPos(dataTableMain.Rows(i)("TPNum")).ToString
 
@@ -191,7 +191,7 @@ Partial Public Class FormMain
                 End Select
 
                 If mDecoder.RaceStatus <> CDecoder_Base.RaceStatusType.rsCheck Then
-                    If mEvent.RaceIdentify.RoundNum > 1 And (mEvent.CurrentGridOrder = 0 Or mEvent.CurrentGridOrder = 2 Or mEvent.CurrentGridOrder = 1) Then
+                    If mEvent.RaceIdentify.RoundNum > 1 And (mEvent.CurrentGridOrder = CRaceClass.GridOrder.BestLap Or mEvent.CurrentGridOrder = CRaceClass.GridOrder.LapAndTime Or mEvent.CurrentGridOrder = CRaceClass.GridOrder.CBest3Lap) Then
                         ' Only rows above this one in the current sort are counted, so NPos
                         ' depends on the ORDER BY chosen earlier. Example: Pos 5 and NPosB 3, with
                         ' one earlier row at NPosB 2 and Pos 4, gives 2 <= 5 and 4 >= 3, so the
@@ -492,16 +492,16 @@ Partial Public Class FormMain
                     .Columns("Pos").Visible = True
                 Else
                     Select Case mEvent.CurrentGridOrder
-                        Case 3, 5, 8, 9
+                        Case CRaceClass.GridOrder.PointLapAndTime, CRaceClass.GridOrder.Untouched, CRaceClass.GridOrder.PointGLap, CRaceClass.GridOrder.PointBestLap
                             .Columns("Pos").Visible = False
                             .Columns("NPos").Visible = True
-                        Case 0, 1, 2
+                        Case CRaceClass.GridOrder.BestLap, CRaceClass.GridOrder.CBest3Lap, CRaceClass.GridOrder.LapAndTime
                             .Columns("Pos").Visible = True
                             .Columns("NPos").Visible = True
-                        Case 10
+                        Case CRaceClass.GridOrder.FinalPoint
                             .Columns("Pos").Visible = False
                             .Columns("NPos").Visible = False
-                        Case 11
+                        Case CRaceClass.GridOrder.FinalLapAndTime
                             .Columns("Pos").Visible = False
                             .Columns("NPos").Visible = False
                     End Select
