@@ -168,8 +168,7 @@ Public Class CDecoderICTag
 
         ' No time record is awaited: the start offset is zero and the start moment is the PC
         ' clock, so decoderStartTimeSet is True at once.
-        Dim tmpTime As Long = 0
-        startTimeInSecond = tmpTime
+        startTimeInSecond = 0
         _startTime = Now()
         startTimeStr = Now.ToString("yyyy-MM-dd HH:mm:ss")
         decoderStartTimeSet = True

@@ -92,8 +92,8 @@ Friend Class CICTagLastPassTimeList
             lastPassTime.Add(obj)
         End If
     End Sub
-    Public Function FindBySerialNum(pPassTime As CICTagLastPassTime)
-        If pPassTime.SerialNum = SerialNumToFind Then
+    Public Function FindBySerialNum(pLastPassTime As CICTagLastPassTime)
+        If pLastPassTime.SerialNum = SerialNumToFind Then
             Return True
         End If
         Return False

@@ -51,8 +51,7 @@ Public Class CLogger
 
         Dim key As String = "YOUR_SERVICE_KEY"
 
-        Dim pgMode As String = ""
-        pgMode = "M"
+        Dim pgMode As String = "M"
 
         Dim inputData As String
         inputData = "host_name=" + mPCInfo.HostName + "&pg_status=" + pPGStat + "&key=" + key + "&sid=" + mPCInfo.SID + _

@@ -82,8 +82,7 @@ Public Class CPCInfo
     End Function
 
     Public Function GetOSName() As String
-        Dim mOSName As String = My.Computer.Info.OSFullName
-        Return mOSName
+        Return My.Computer.Info.OSFullName
     End Function
 
     Public Function GetTotalPhysicalMemory() As Integer

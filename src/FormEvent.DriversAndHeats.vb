@@ -111,7 +111,7 @@ Partial Public Class FormEvent
             Dim sc As String()
 
             ' sc(0) is the class id from the "id:name" item text.
-            sc = CType(.SelectedItem.ToString.Split(":"c), String())
+            sc = .SelectedItem.ToString.Split(":"c)
             driver.EventID = FormMain.mEvent.EventID
             driver.ClassID = CType(sc(0), Integer)
 

@@ -11,7 +11,7 @@ Partial Public Class FormEvent
     ''' copy option, the copy is opened for editing, and cancelling that edit deletes the current
     ''' event.
     ''' </summary>
-    Private Sub ButtonEventSetup_Click _
+    Private Sub ButtonEventSelect_Click _
         (ByVal sender As Object, ByVal e As System.EventArgs) _
              Handles ButtonEventSelect.Click
 

@@ -872,7 +872,7 @@ Partial Public Class FormEvent
         da.Fill(dp)
         da.Dispose()
 
-        For j As Integer = 0 To CInt(dp.Rows.Count - 1)
+        For j As Integer = 0 To dp.Rows.Count - 1
 
             Dim com As SQLiteCommand
             com = FormMain.con.CreateCommand

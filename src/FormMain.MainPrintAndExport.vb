@@ -8,7 +8,7 @@ Partial Public Class FormMain
     ''' Draws one page of the heat sheet: header, standings, then lap times in columns. It is called
     ''' once per page until HasMorePages is False.
     ''' </summary>
-    Private Sub PrintDocumentMain2_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles PrintDocumentMain.PrintPage
+    Private Sub PrintDocumentMain_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles PrintDocumentMain.PrintPage
 
         Dim marginLeft As Single = e.MarginBounds.Left
         Dim marginTop As Single = e.MarginBounds.Top

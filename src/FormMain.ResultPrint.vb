@@ -230,7 +230,7 @@ Partial Public Class FormMain
 
         ' The round combo index is cast straight to RoundCdType, so the combo item order must
         ' match that enum's values.
-        mEvent.GetRaceType(CInt(ComboBoxResultTotalClass.SelectedIndex), CType(ComboBoxResultTotalRound.SelectedIndex, CDecoder_Base.RoundCdType), rdType)
+        mEvent.GetRaceType(ComboBoxResultTotalClass.SelectedIndex, CType(ComboBoxResultTotalRound.SelectedIndex, CDecoder_Base.RoundCdType), rdType)
 
         ' These page and row statics belong to this handler only. They are separate from those of
         ' the result printout and follow the same reset rules.
