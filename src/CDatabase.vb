@@ -32,7 +32,7 @@ Public Class CDatabase
     End Property
 
     ''' <summary>
-    ''' Mode 0 gets the practice file and tables (m_tp). Mode 1 gets the race file and tables
+    ''' amPractice gets the practice file and tables (m_tp). amRace gets the race file and tables
     ''' (m_entry, m_class and the rest). No other value sets a file name.
     ''' </summary>
     Public Sub New(ByVal pMode As Integer)
@@ -608,7 +608,7 @@ Public Class CDatabase
     End Sub
 
     ''' <summary>
-    ''' Only mode 0 deletes anything. Resetting the session_id counter to 0 makes the next
+    ''' Only amPractice deletes anything. Resetting the session_id counter to 0 makes the next
     ''' GetSeq("session_id") return 1.
     ''' </summary>
     Public Sub DeleteAllLapData()
@@ -866,7 +866,7 @@ Public Class CDatabase
     End Sub
 
     ''' <summary>
-    ''' Session 0 returns the configured address. In mode 1 the result is always "". With no m_tp
+    ''' Session 0 returns the configured address. In amRace the result is always "". With no m_tp
     ''' row, the left join returns a null address, which becomes "".
     ''' </summary>
     Public Function GetMailTo(ByVal pSessionID As Integer) As String
