@@ -227,17 +227,17 @@ Partial Public Class FormMain
                     Case CRaceClass.GridOrder.FinalLapAndTime
                     Case CRaceClass.GridOrder.FinalPoint
                     Case CRaceClass.GridOrder.PointLapAndTime
-                        txtContents = txtContents & If(IsDBNull(dataTableResult.Rows(i).Item("best_lap")), "", (dataTableResult.Rows(i).Item("best_lap") / 1000).ToString("0.000")) & vbTab & vbCrLf
+                        txtContents = txtContents & If(IsDBNull(dataTableResult.Rows(i).Item("best_lap")), "", CDbl(dataTableResult.Rows(i).Item("best_lap") / 1000).ToString("0.000")) & vbTab & vbCrLf
                     Case CRaceClass.GridOrder.PointGLap
-                        txtContents = txtContents & If(IsDBNull(dataTableResult.Rows(i).Item("cont2_best_lap")), "", (dataTableResult.Rows(i).Item("cont2_best_lap") / 1000).ToString("0.000")) & vbTab & vbCrLf
+                        txtContents = txtContents & If(IsDBNull(dataTableResult.Rows(i).Item("cont2_best_lap")), "", CDbl(dataTableResult.Rows(i).Item("cont2_best_lap") / 1000).ToString("0.000")) & vbTab & vbCrLf
                     Case CRaceClass.GridOrder.Untouched, CRaceClass.GridOrder.PointBestLap
-                        txtContents = txtContents & If(IsDBNull(dataTableResult.Rows(i).Item("best_lap")), "", (dataTableResult.Rows(i).Item("best_lap") / 1000).ToString("0.000")) & vbTab & vbCrLf
+                        txtContents = txtContents & If(IsDBNull(dataTableResult.Rows(i).Item("best_lap")), "", CDbl(dataTableResult.Rows(i).Item("best_lap") / 1000).ToString("0.000")) & vbTab & vbCrLf
                     Case CRaceClass.GridOrder.BestLap
-                        txtContents = txtContents & If(IsDBNull(dataTableResult.Rows(i).Item("best_lap")), "", (dataTableResult.Rows(i).Item("best_lap") / 1000).ToString("0.000")) & vbTab & vbCrLf
+                        txtContents = txtContents & If(IsDBNull(dataTableResult.Rows(i).Item("best_lap")), "", CDbl(dataTableResult.Rows(i).Item("best_lap") / 1000).ToString("0.000")) & vbTab & vbCrLf
                     Case CRaceClass.GridOrder.CBest3Lap
-                        txtContents = txtContents & If(IsDBNull(dataTableResult.Rows(i).Item("cont_best_lap")), "", (dataTableResult.Rows(i).Item("cont_best_lap") / 1000).ToString("0.000")) & vbTab & vbCrLf
+                        txtContents = txtContents & If(IsDBNull(dataTableResult.Rows(i).Item("cont_best_lap")), "", CDbl(dataTableResult.Rows(i).Item("cont_best_lap") / 1000).ToString("0.000")) & vbTab & vbCrLf
                     Case CRaceClass.GridOrder.LapAndTime
-                        txtContents = txtContents & If(IsDBNull(dataTableResult.Rows(i).Item("best_lap")), "", (dataTableResult.Rows(i).Item("best_lap") / 1000).ToString("0.000")) & vbTab & vbCrLf
+                        txtContents = txtContents & If(IsDBNull(dataTableResult.Rows(i).Item("best_lap")), "", CDbl(dataTableResult.Rows(i).Item("best_lap") / 1000).ToString("0.000")) & vbTab & vbCrLf
                     Case Else
                 End Select
 
@@ -409,10 +409,12 @@ Partial Public Class FormMain
                 classCondition = " and c.class_name=@className "
             End If
             Dim dataHide As String = ""
+            Dim tpJoin As String = ""
             If My.Settings.secretMode Then
+                tpJoin = " left join m_tp on m_tp.tp_no = h.tp_no"
                 dataHide = " and (m_tp.data_hide = 0 or m_tp.data_hide is null)"
             End If
-            query = "select h.tp_no TPNum, c.class_name Class, e.driver_name Driver from session_h h left join m_tp on m_tp.tp_no = h.tp_no, m_entry e, m_class c " _
+            query = "select h.tp_no TPNum, c.class_name Class, e.driver_name Driver from session_h h" & tpJoin & ", m_entry e, m_class c " _
                 & " where h.tp_no = e.tp_no And h.event_id = e.event_id and e.class_id = c.id and e.event_id = c.event_id " _
                 & " and h.event_id = " & mEvent.EventID.ToString & classCondition & dataHide & " group by h.tp_no order by min(best_lap)"
             Dim adapter As New SQLiteDataAdapter(query, mDecoder.DBConnectionLap)

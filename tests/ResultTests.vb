@@ -88,6 +88,36 @@ Public Class ResultTests
     End Sub
 
     <Fact>
+    Public Sub BestLapChartDrawsTheRacesOfTheRaceDatabase()
+        OnUi(Sub()
+            Dim lMain As FormMain = Home.Main
+            TimedHeat("Chart Cup")
+            lMain.ComboBoxBestLapClassSelect.SelectedIndex = 0
+            lMain.ComboBoxBestLapChartRange.Text = "10"
+            CallPrivate(lMain, "ButtonBLChartUpdate_Click")
+            Assert.Equal({"Driver 1", "Driver 2", "Driver 3"}, lMain.ChartBestLap.Series.Select(Function(s) s.LegendText).ToArray())
+            Assert.Equal(11.0, lMain.ChartBestLap.Series(0).Points(0).YValue)
+        End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ResultBoardWritesBestLapsInSecondsWithTheirDecimals()
+        OnUi(Sub()
+            TimedHeat("Board Cup")
+            ' Timing Board is ticked as the main window opens.
+            Answer = Windows.Forms.DialogResult.Yes
+            Try
+                CallPrivate(Home.Main, "RaceEnd")
+            Finally
+                Answer = Windows.Forms.DialogResult.OK
+            End Try
+            Dim lBoard() As String = IO.File.ReadAllLines("resultBoard.txt")
+            Assert.Equal("P1" & vbTab & "Driver 2" & vbTab & vbTab & "3" & vbTab & "0:35.500" & vbTab & "11.800" & vbTab, lBoard(1))
+            Assert.EndsWith(vbTab & "11.000" & vbTab, lBoard(2))
+        End Sub)
+    End Sub
+
+    <Fact>
     Public Sub MainWindowCopesWithNoRowsAndNoCurrentCell()
         OnUi(Sub()
             Dim lMain As FormMain = Home.Main
